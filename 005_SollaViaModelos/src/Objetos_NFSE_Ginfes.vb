@@ -820,3 +820,101 @@ Public Class OrgaoGerador
         End Set
     End Property
 End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class NFSE
+
+    Private nfseField() As NFSENfse
+
+    <XmlElementAttribute("Nfse")>
+    Public Property Nfse() As NFSENfse()
+        Get
+            Return Me.nfseField
+        End Get
+        Set
+            Me.nfseField = value
+        End Set
+    End Property
+End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class IdentificacaoNfse
+
+    Private numeroField As String
+
+    Private codigoVerificacaoField As String
+
+    Public Property Numero() As String
+        Get
+            Return Me.numeroField
+        End Get
+        Set
+            Me.numeroField = value
+        End Set
+    End Property
+
+    Public Property CodigoVerificacao() As String
+        Get
+            Return Me.codigoVerificacaoField
+        End Get
+        Set
+            Me.codigoVerificacaoField = value
+        End Set
+    End Property
+End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class TomadorServicoIdentificacaoTomador
+
+    Private cpfCnpjField As TomadorServicoIdentificacaoTomadorCpfCnpj
+
+    Public Property CpfCnpj() As TomadorServicoIdentificacaoTomadorCpfCnpj
+        Get
+            Return Me.cpfCnpjField
+        End Get
+        Set
+            Me.cpfCnpjField = value
+        End Set
+    End Property
+End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class TomadorServicoIdentificacaoTomadorCpfCnpj
+
+    Private cnpjField As String
+
+    Public Property Cnpj() As String
+        Get
+            Return Me.cnpjField
+        End Get
+        Set
+            Me.cnpjField = value
+        End Set
+    End Property
+End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class TomadorServicoEndereco
+End Class
+
+<SerializableAttribute(),
+ DesignerCategoryAttribute("code"),
+ XmlTypeAttribute(AnonymousType:=True, Namespace:="http://www.ginfes.com.br/tipos"),
+ XmlRootAttribute(Namespace:="http://www.ginfes.com.br/tipos", IsNullable:=False)>
+Public Class TomadorServicoContato
+End Class
