@@ -16,7 +16,7 @@ Namespace NfeStatusServico4.nfce.homologacao.sp
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
      System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true)>  _
     Partial Public Class nfeCabecMsg
-        Inherits System.Xml.XmlElement
+        Inherits System.Web.Services.Protocols.SoapHeader
         
         Private cUFField As String
         
@@ -79,7 +79,7 @@ Namespace NfeStatusServico4.nfce.homologacao.sp
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
      System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true)>  _
     Partial Public Class nfeCabecMsgResponse
-        Inherits System.Xml.XmlElement
+        Inherits System.Web.Services.Protocols.SoapHeader
         
         Private cUFField As String
         
