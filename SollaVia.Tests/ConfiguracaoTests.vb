@@ -3,7 +3,7 @@ Imports SollaVia.BLL
 Public Class ConfiguracaoTests
 
     Public Sub New()
-        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "sollavia-" & Guid.NewGuid().ToString("N"))).FullName
+        NovaPastaDeTrabalho()
     End Sub
 
     <Fact>

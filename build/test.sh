@@ -3,9 +3,12 @@
 set -e
 cd "$(dirname "$0")/.."
 dotnet build SollaVia.sln -nologo -v q -clp:ErrorsOnly
+bash build/servicos.sh
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+export LANG=pt_BR.UTF-8
+x=""; [ -n "$DISPLAY" ] || x="xvfb-run -a"
 set +e
-mono "$runner" SollaVia.Tests/bin/Debug/SollaVia.Tests.dll -parallel none -xml build/resultado.xml
+$x mono "$runner" SollaVia.Tests/bin/Debug/SollaVia.Tests.dll -parallel none -xml build/resultado.xml
 rc=$?
 passed=$(grep -o 'passed="[0-9]*"' build/resultado.xml | head -1 | tr -dc 0-9)
 failed=$(grep -o 'failed="[0-9]*"' build/resultado.xml | head -1 | tr -dc 0-9)

@@ -518,6 +518,7 @@ Partial Class MonitorNfe
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "MonitorNfe"
+        Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Cliente - [<NomeCliente>] - Sistema SollaVia Service"
         Me.menuNfe.ResumeLayout(False)

@@ -1,0 +1,3 @@
+Public Class aguardeWaitForm
+    Inherits DevExpress.XtraWaitForm.WaitForm
+End Class

@@ -1,0 +1,10 @@
+#!/bin/bash
+# Starts the program: builds it if needed, starts the local services, and runs SollaVia.exe from its folder
+# under Mono, on the display there is or under xvfb-run when there is none.
+set -e
+cd "$(dirname "$0")/.."
+[ -f 001_SollaVia/src/bin/Debug/SollaVia.exe ] || dotnet build SollaVia.sln -nologo -v q -clp:ErrorsOnly
+bash build/servicos.sh
+cd 001_SollaVia/src/bin/Debug
+export LANG=pt_BR.UTF-8
+if [ -n "$DISPLAY" ]; then exec mono SollaVia.exe; else exec xvfb-run -a -s "-screen 0 1280x1024x24" mono SollaVia.exe; fi
