@@ -14,3 +14,24 @@ Module Ambiente
         RalvatraInfo.id_perfil_cliente = pintIdPerfil
     End Sub
 End Module
+
+' Executa uma ação da tela fechando cada MessageBox que ela abrir; devolve os textos mostrados.
+Module Mensagens
+    Public Function FechandoMensagens(pAcao As Action) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim relogio As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler relogio.Tick, Sub()
+                                     For Each caixa In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                         textos.Add(CStr(caixa.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(caixa)))
+                                         caixa.Close()
+                                     Next
+                                 End Sub
+        relogio.Start()
+        Try
+            pAcao()
+        Finally
+            relogio.Stop()
+        End Try
+        Return textos
+    End Function
+End Module
