@@ -1,5 +1,6 @@
 #!/bin/bash
-# Starts the local services the program talks to (idempotent): MariaDB on 127.0.0.1:3306 with the ralvatra schema.
+# Starts the local services the program talks to (idempotent): MariaDB on 127.0.0.1:3306 with the ralvatra schema,
+# and the stand-ins for the outside servers (stubs/iniciar.sh).
 set -e
 cd "$(dirname "$0")/.."
 
@@ -31,3 +32,6 @@ for h in localhost 127.0.0.1; do
     GRANT ALL ON ralvatra.* TO 'ralvatra'@'$h', 'app_user'@'$h', '<db_user>'@'$h', 'sollavia'@'$h';"
 done
 echo "MariaDB: 127.0.0.1:3306, banco ralvatra, login do perfil sollavia/sollavia"
+
+# --- stand-ins: SEFAZ + translator + IP echo on :8780, SMTP on :2525, test certificate ---
+bash stubs/iniciar.sh

@@ -95,7 +95,7 @@ Public Class ConfigComunicacaoDAL
     ''' </summary>
     Public Function IPCliente() As String Implements SollaVia.DAL.IConfigComunicacao.IPCliente
         Try
-            Dim response As HttpWebResponse = DirectCast(WebRequest.Create("https://www.servidor.example/ralvatranfe/request/handler.ashx").GetResponse(), HttpWebResponse)
+            Dim response As HttpWebResponse = DirectCast(WebRequest.Create(If(System.Configuration.ConfigurationManager.AppSettings("url_ip_cliente"), "https://www.servidor.example/ralvatranfe/request/handler.ashx")).GetResponse(), HttpWebResponse)
 
             Dim responseStream As IO.Stream = response.GetResponseStream()
             Dim reader As New IO.StreamReader(responseStream, System.Text.Encoding.UTF8)
