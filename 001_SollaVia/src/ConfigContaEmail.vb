@@ -81,13 +81,13 @@ Public Class ConfigContaEmail
                     Dim bmp As New Bitmap(assinaturaPictureBox.Image)
                     Dim strpathassinatura As String = String.Empty
                     '' Cria a pasta de Assinatura        
-                    If Not Directory.Exists(Directory.GetCurrentDirectory & "\email") Then
-                        Directory.CreateDirectory(Directory.GetCurrentDirectory & "\email")
+                    If Not Directory.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "email") Then
+                        Directory.CreateDirectory(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "email")
                     End If
                     Dim fileinfo As New FileInfo(assinaturaOpenFileDialog.FileName)
                     ' The extension comes from the dialog's file name. After loading, that name is
                     ' the previously saved signature path.
-                    strpathassinatura = Directory.GetCurrentDirectory & "\email\assinatura" & fileinfo.Extension
+                    strpathassinatura = Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "email" & Path.DirectorySeparatorChar & "assinatura" & fileinfo.Extension
                     bmp.Save(strpathassinatura)
                     infoconfigcontaemail.assinaturaimagem = strpathassinatura
                 End If

@@ -73,11 +73,11 @@ Public Class ConsultaDanfePortal
 
                     ' The path depends on the process working directory, not the executable
                     ' folder.
-                    strPathDanfe = System.IO.Directory.GetCurrentDirectory() & "\danfe\"
+                    strPathDanfe = System.IO.Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "danfe" & Path.DirectorySeparatorChar
                     Dim strNomeArquivoXML As String = "NFe"
 
                     ' The folder is one per invoice, for example "...\danfe\Serie_1-Nota_123".
-                    ' File paths below add "\" and the file name to it.
+                    ' File paths below add the path separator and the file name to it.
                     strPathDanfe = strPathDanfe & "Serie_" & nfeDataGridView.Rows(e.RowIndex).Cells("nf_serie").Value.ToString & "-"
                     strPathDanfe = strPathDanfe & "Nota_" & nfeDataGridView.Rows(e.RowIndex).Cells("nota_fiscal").Value.ToString
 
@@ -112,13 +112,13 @@ Public Class ConsultaDanfePortal
                     End If
                     ' The file is rewritten on every click, so it always matches the XML currently
                     ' in the grid row.
-                    If System.IO.File.Exists(strPathDanfe & "\" & strNomeArquivoXML) = True Then
-                        System.IO.File.Delete(strPathDanfe & "\" & strNomeArquivoXML)
+                    If System.IO.File.Exists(strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML) = True Then
+                        System.IO.File.Delete(strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML)
                     End If
 
                     ' The default UTF8Encoding writes no byte order mark. Formatting.None adds no
                     ' indentation to the loaded content.
-                    Dim xmlEscritor As XmlTextWriter = New XmlTextWriter(strPathDanfe & "\" & strNomeArquivoXML, New UTF8Encoding())
+                    Dim xmlEscritor As XmlTextWriter = New XmlTextWriter(strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML, New UTF8Encoding())
 
                     xmlEscritor.Formatting = Formatting.None
                     xmlDadosXML.Save(xmlEscritor)
@@ -134,7 +134,7 @@ Public Class ConsultaDanfePortal
 
                         ' This also runs for the e-mail column, so the report is built before
                         ' every NF-e e-mail as well.
-                        objDanfe.RetornaDanfeNFe(strPathDanfe & "\" & strNomeArquivoXML, rptDanfe)
+                        objDanfe.RetornaDanfeNFe(strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML, rptDanfe)
 
                         SplashScreenManager.CloseForm()
 
@@ -157,7 +157,7 @@ Public Class ConsultaDanfePortal
                         Dim objDanfe As DanfeCCeBLL = New DanfeCCeBLL
                         Dim rptDanfe As danfecceXtraReport = New danfecceXtraReport
 
-                        objDanfe.RetornaDanfeCCe(strPathDanfe & "\" & strNomeArquivoXML, rptDanfe)
+                        objDanfe.RetornaDanfeCCe(strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML, rptDanfe)
 
                         SplashScreenManager.CloseForm()
 
@@ -183,7 +183,7 @@ Public Class ConsultaDanfePortal
                     If Convert.ToString(nfeDataGridView.Columns(e.ColumnIndex).Name).ToLower = "emaildanfe" Then
                         If blnServicoEmailAutomatico = True Then
 
-                            Dim strPathArquivoEmailDanfe As String = strPathDanfe & "\" & strNomeArquivoXML
+                            Dim strPathArquivoEmailDanfe As String = strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML
 
                             ' Only the XML is checked for existence. The PDF path below is built
                             ' by name and not checked.
@@ -261,11 +261,11 @@ Public Class ConsultaDanfePortal
                                         ' The send is recorded only after the sends return without
                                         ' an exception. If a send fails, the catch block is
                                         ' reached and nothing is recorded.
-                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeNFe, strPathDanfe & "\" & strNomeArquivoXML)
+                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeNFe, strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML)
                                     ElseIf nfeDataGridView.Rows(e.RowIndex).Cells("tipo").Value.ToString = "1" Then
-                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeCancelado, strPathDanfe & "\" & strNomeArquivoXML)
+                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeCancelado, strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML)
                                     ElseIf nfeDataGridView.Rows(e.RowIndex).Cells("tipo").Value.ToString = "3" Then
-                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeCCe, strPathDanfe & "\" & strNomeArquivoXML)
+                                        objEmail.RegistrarEnvioEmail(enuDANFE.DanfeCCe, strPathDanfe & Path.DirectorySeparatorChar & strNomeArquivoXML)
                                     End If
 
                                     MessageBox.Show("E-mail enviado com sucesso:" & vbCrLf & strSucessoEmail, RalvatraInfo.Sistema, MessageBoxButtons.OK, MessageBoxIcon.Information)

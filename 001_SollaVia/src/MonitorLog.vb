@@ -84,9 +84,9 @@ Public Class MonitorLog
             'set the new title bar icon
             Me.Icon = Icon.FromHandle(icone.GetHicon())
 
-            ' The series subfolder is joined to the base folder with a backslash. If the folder
+            ' The series subfolder is joined to the base folder with the path separator. If the folder
             ' does not exist, no file is read and the grid stays empty.
-            Dim diretorioNotas As String = arquivo & "\" & strDiretorioSerieNota
+            Dim diretorioNotas As String = arquivo & Path.DirectorySeparatorChar & strDiretorioSerieNota
 
             ' Carrega o log de validação do XML da Nota Fiscal Eletrônica
             If System.IO.Directory.Exists(diretorioNotas) Then

@@ -18,7 +18,7 @@ Partial Public Class MonitorNfe
 
         ' INÍCIO DO ARQUIVO SEQUENCIA *****************************************************************
 
-        Dim strArquivos As String() = Directory.GetFiles(pdiretorio.diretorio_saida, "*.txt", SearchOption.TopDirectoryOnly)
+        Dim strArquivos As String() = Directory.GetFiles(pdiretorio.diretorio_saida, "*.txt", SearchOption.TopDirectoryOnly).Union(Directory.GetFiles(pdiretorio.diretorio_saida, "*.TXT", SearchOption.TopDirectoryOnly)).ToArray
 
         For Each arquivo As String In strArquivos
 
@@ -32,16 +32,16 @@ Partial Public Class MonitorNfe
 
                     ' The envio and log folders are taken from the current working directory, so
                     ' changing that directory moves where files are written and read.
-                    If Not Directory.Exists(Directory.GetCurrentDirectory() + "\envio") Then
-                        Directory.CreateDirectory(Directory.GetCurrentDirectory() + "\envio")
+                    If Not Directory.Exists(Directory.GetCurrentDirectory() + Path.DirectorySeparatorChar + "envio") Then
+                        Directory.CreateDirectory(Directory.GetCurrentDirectory() + Path.DirectorySeparatorChar + "envio")
                     End If
 
                     ' File.Copy without overwrite throws if the target exists, so an earlier copy
                     ' with the same name is removed first.
-                    If File.Exists(Directory.GetCurrentDirectory() & "\envio\" & Path.GetFileNameWithoutExtension(arquivo) & ".txt") Then
-                        File.Delete(Directory.GetCurrentDirectory() & "\envio\" & Path.GetFileNameWithoutExtension(arquivo) & ".txt")
+                    If File.Exists(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(arquivo) & ".txt") Then
+                        File.Delete(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(arquivo) & ".txt")
                     End If
-                    File.Copy(arquivo, Directory.GetCurrentDirectory() & "\envio\" & Path.GetFileNameWithoutExtension(arquivo) & ".txt")
+                    File.Copy(arquivo, Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(arquivo) & ".txt")
 
                     ' FIM DO ARQUIVO SEQUENCIA ****************************************************************
 
@@ -83,7 +83,7 @@ Partial Public Class MonitorNfe
 
         Dim arquivosTXT As String()
 
-        arquivosTXT = Directory.GetFiles(Directory.GetCurrentDirectory() & "\envio\", "*.txt", SearchOption.TopDirectoryOnly)
+        arquivosTXT = Directory.GetFiles(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar, "*.txt", SearchOption.TopDirectoryOnly)
 
         For Each arquivoTXT As String In arquivosTXT
             Try
@@ -134,7 +134,7 @@ Partial Public Class MonitorNfe
                         ' & binds more loosely than +, so p + 1 is added first. The parts are
                         ' named name_1, name_2 and so on, in file order. The writer appends, so an
                         ' existing part with the same name gets this text added to its end.
-                        Dim streamArquivoSEQUENCIA As StreamWriter = New StreamWriter(Directory.GetCurrentDirectory() & "\envio\" & Path.GetFileNameWithoutExtension(arquivoTXT) & "_" & p + 1 & ".notasfiscais", True, codificacao)
+                        Dim streamArquivoSEQUENCIA As StreamWriter = New StreamWriter(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(arquivoTXT) & "_" & p + 1 & ".notasfiscais", True, codificacao)
                         streamArquivoSEQUENCIA.Write(arquivos.Item(p))
                         streamArquivoSEQUENCIA.Close()
 
@@ -278,8 +278,8 @@ Partial Public Class MonitorNfe
 
             If Me.WindowState = FormWindowState.Normal Then
 
-                If Not Directory.Exists(Directory.GetCurrentDirectory() + "\" + "log_" + pstrTipo) Then
-                    Directory.CreateDirectory(Directory.GetCurrentDirectory() + "\" + "log_" + pstrTipo)
+                If Not Directory.Exists(Directory.GetCurrentDirectory() + Path.DirectorySeparatorChar + "log_" + pstrTipo) Then
+                    Directory.CreateDirectory(Directory.GetCurrentDirectory() + Path.DirectorySeparatorChar + "log_" + pstrTipo)
                 End If
 
                 Dim dataSet As DataSet = New DataSet
@@ -287,9 +287,9 @@ Partial Public Class MonitorNfe
 
                 ' The log file is <working directory>\log_<tipo>\<pstrArquivo>_<tipo>.xml, and its
                 ' table must be named after pstrTipo to be bound.
-                If File.Exists(Directory.GetCurrentDirectory() & "\log_" & pstrTipo & "\" & pstrArquivo & "_" & pstrTipo & ".xml") Then
+                If File.Exists(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & pstrArquivo & "_" & pstrTipo & ".xml") Then
 
-                    dataSet.ReadXml(Directory.GetCurrentDirectory() & "\log_" & pstrTipo & "\" & pstrArquivo & "_" & pstrTipo & ".xml")
+                    dataSet.ReadXml(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & pstrArquivo & "_" & pstrTipo & ".xml")
 
                     SetDataSource(plogDataGridView, dataSet, pstrTipo, String.Empty)
 
@@ -347,9 +347,9 @@ Partial Public Class MonitorNfe
 
                 ' The monitoring file is <working directory>\<pstrArquivo>.xml and must contain a
                 ' table named "monitoramento".
-                If File.Exists(Directory.GetCurrentDirectory() & "\" & pstrArquivo & ".xml") Then
+                If File.Exists(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & pstrArquivo & ".xml") Then
 
-                    dataSet.ReadXml(Directory.GetCurrentDirectory() & "\" & pstrArquivo & ".xml")
+                    dataSet.ReadXml(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
 
                     SetDataSource(plogDataGridView, dataSet, "monitoramento", String.Empty)
 

@@ -579,7 +579,7 @@ Partial Public Class MonitorNfe
                     NotificacaoSistema(1000, "Pré-Visualização do DANFE NF-e - Aguardando confirmação do usuário para envio na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     ' Icon paths are built from the process working directory, not the executable
                     ' folder. Starting the program from another directory makes these loads throw.
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & "\Resources\esperadanfe.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "esperadanfe.ico")
 
                     'Monta o Danfe-NFe
                     DanfeNFeBLL = New DanfeNFeBLL
@@ -606,7 +606,7 @@ Partial Public Class MonitorNfe
                     strTipo = "DANFE CC-e"
 
                     NotificacaoSistema(1000, "Pré-Visualização do DANFE CC-e - Aguardando confirmação do usuário para envio na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & "\Resources\esperadanfe.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "esperadanfe.ico")
 
                     'Monta o Danfe-CCe
                     DanfeCCeBLL = New DanfeCCeBLL
@@ -633,7 +633,7 @@ Partial Public Class MonitorNfe
                         blnEnviarDanfeNFe = True
 
                         NotificacaoSistema(1000, "Liberado pelo usuário para envio na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
-                        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & "\Resources\processando.ico")
+                        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando.ico")
 
                         LogSistemaInfo.Hora = DateTime.Now.ToLongTimeString()
                         LogSistemaInfo.Descricao = strTipo & " - Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] liberada pelo usuário para envio na Receita Federal do Brasil"
@@ -699,7 +699,7 @@ Partial Public Class MonitorNfe
                         Dim lstEmailDanfeAnexo As New List(Of EmailDanfeAnexo)
                         Dim emailDanfeAnexo As New EmailDanfeAnexo
 
-                        msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory & "\Resources\enviandoemail.ico")
+                        msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "enviandoemail.ico")
 
                         emailDanfeAnexo.anexo = pstrArquivo
                         lstEmailDanfeAnexo.Add(emailDanfeAnexo)
@@ -748,7 +748,7 @@ Partial Public Class MonitorNfe
                         ConfigContaEmailBLL.RegistrarEnvioEmail(penuDanfe, pstrArquivo)
 
                         NotificacaoSistema(1000, "Enviado com sucesso para o destinatário.", enuNotificacaoSistema.Informacao)
-                        msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory & "\Resources\processando.ico")
+                        msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando.ico")
 
                         LogSistemaInfo.Hora = DateTime.Now.ToLongTimeString()
                         LogSistemaInfo.Descricao = strTipo & " - Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] enviado com sucesso para o destinatário"
@@ -781,7 +781,7 @@ Partial Public Class MonitorNfe
         verificacaoTimer.Start()
         verificacaoTimer.Tag = "Ativo"
         NotificacaoSistema(0, "Serviço Inicializado", enuNotificacaoSistema.Informacao)
-        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & "\Resources\iniciar.ico")
+        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar.ico")
         ' Context menu items are addressed by position. Reordering the menu changes which items
         ' these lines toggle. Items 1 and 2 are always set to opposite states.
         menuNfe.Items(1).Enabled = True
@@ -809,7 +809,7 @@ Partial Public Class MonitorNfe
         verificacaoTimer.Stop()
         verificacaoTimer.Tag = "Parado"
         NotificacaoSistema(0, "Serviço Parado", enuNotificacaoSistema.Informacao)
-        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & "\Resources\parar.ico")
+        msgNotifyIcon.Icon = New System.Drawing.Icon(IO.Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "parar.ico")
         menuNfe.Items(1).Enabled = False
         menuNfe.Items(2).Enabled = True
         tsbIniciarServico.Enabled = True

@@ -447,7 +447,7 @@ Partial Public Class MonitorNfe
                     ' is "abc_ID", then "123" is added, giving "abc_ID123". If "_id" is missing,
                     ' IndexOf gives -1 and PosId is 2, so only the first two characters are kept.
                     Dim PosId As Integer = Convert.ToString(Monitoramento.arquivo).ToLower.IndexOf("_id", 0) + 3
-                    DirComunicacao = Convert.ToString(Monitoramento.arquivo).Substring(0, PosId)
+                    DirComunicacao = Convert.ToString(Monitoramento.arquivo).Substring(0, PosId).ToLower.Replace("_id", "_ID")
 
                     ' With no underscore after the id, only the part through "_id" is used as the
                     ' folder name.
@@ -481,12 +481,12 @@ Partial Public Class MonitorNfe
                     ' the subfolder. Otherwise only the base folder is opened.
                     If ConfigDiretorioInfo.criapasta_entrada = 1 Then 'Por Pasta
                         If monitoramentoDataGridView.Rows(e.RowIndex).Cells("downloadnfe").Value = "1" Then
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & "\" & Monitoramento.arquivo)
+                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & Monitoramento.arquivo.ToLower.Replace("_id", "_ID"))
                         ElseIf monitoramentoDataGridView.Rows(e.RowIndex).Cells("comprovanteentregacte").Value = "1" Or
                          monitoramentoDataGridView.Rows(e.RowIndex).Cells("desacordocte").Value = "1" Then
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & "\" & DirComunicacao)
+                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & DirComunicacao)
                         Else
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_entrada & "\" & DirComunicacao)
+                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_entrada & Path.DirectorySeparatorChar & DirComunicacao)
                         End If
 
                     Else
@@ -511,7 +511,7 @@ Partial Public Class MonitorNfe
                     End If
 
                     ' If the folder does not exist, the click does nothing. No message is shown.
-                    If Directory.Exists(DirValidacao & "\" & DirComunicacao) Then
+                    If Directory.Exists(DirValidacao & Path.DirectorySeparatorChar & DirComunicacao) Then
                         MonitorLog.CarregaForm(Monitoramento, ConfigDiretorioInfo, DirComunicacao)
                     End If
                 End If
@@ -541,7 +541,7 @@ Partial Public Class MonitorNfe
 
                 ' The icons are loaded from Resources under the process working directory. A
                 ' missing file throws, and the error surfaces wrapped by the handler below.
-                msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\configurando.ico")
+                msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "configurando.ico")
                 ' The timer is stopped while the modal dialog is open so no Tick runs during
                 ' configuration. It is re-enabled whatever the outcome.
                 verificacaoTimer.Enabled = False
@@ -560,7 +560,7 @@ Partial Public Class MonitorNfe
                 ' saving.
                 If ConfigServerBLL.ValidaConfigServer() = False Then
                     NotificacaoSistema(0, "É obrigatório configurar o servidor", enuNotificacaoSistema.Aviso)
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\aviso.ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "aviso.ico")
                     LogSistemaInfo.Hora = DateTime.Now.ToLongTimeString
                     LogSistemaInfo.Descricao = "Não foi finalizado a configuração do servidor"
                     LogSistema.Erro(LogSistemaInfo)

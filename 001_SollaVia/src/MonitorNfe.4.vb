@@ -19,7 +19,7 @@ Partial Public Class MonitorNfe
                 NotificacaoSistema(0, "Verificando a Licença do Sistema", enuNotificacaoSistema.Informacao)
                 ' Each icon is loaded from disk on every change. A missing .ico file throws, and
                 ' the error is rewrapped by the catch below.
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\configurando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "configurando.ico")
                 ' A Windows Forms timer keeps ticking while a modal dialog pumps messages, so it
                 ' is stopped here to keep a tick from starting another check during ShowDialog.
                 verificacaoTimer.Enabled = False
@@ -38,7 +38,7 @@ Partial Public Class MonitorNfe
                 If objConfigLicencaBLL.ValidaConfigLicenca() = False Then
 
                     NotificacaoSistema(0, "É obrigatório ativar a licença de uso", enuNotificacaoSistema.Aviso)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\aviso.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "aviso.ico")
 
                     objLogSistemaInfo.Hora = Date.Now.ToLongTimeString
                     objLogSistemaInfo.Descricao = "Não foi ativado a licença de uso do sistema"
@@ -67,7 +67,7 @@ Partial Public Class MonitorNfe
 
                 If retorno = False Then
                     NotificacaoSistema(0, "Licença de uso do sistema inválido", enuNotificacaoSistema.Erro)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\erro.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "erro.ico")
                 End If
 
                 Return retorno
@@ -93,7 +93,7 @@ Partial Public Class MonitorNfe
             If objConfigDirBLL.ValidaConfigDiretorio() = False Then
 
                 NotificacaoSistema(0, "Verificando o Diretório onde está armazenado TXT da NF-e", enuNotificacaoSistema.Informacao)
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\configurando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "configurando.ico")
                 verificacaoTimer.Enabled = False
 
                 NotificacaoSistema(0, "Configurar os Diretórios", enuNotificacaoSistema.Informacao)
@@ -107,7 +107,7 @@ Partial Public Class MonitorNfe
                 If objConfigDirBLL.ValidaConfigDiretorio() = False Then
 
                     NotificacaoSistema(0, "É obrigatório configurar os diretórios", enuNotificacaoSistema.Aviso)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\aviso.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "aviso.ico")
 
                     objLogSistemaInfo.Hora = Date.Now.ToLongTimeString
                     objLogSistemaInfo.Descricao = "Não foram configurados os diretórios de armazenamento do TXT da NF-e"
@@ -145,7 +145,7 @@ Partial Public Class MonitorNfe
             If objConfigComuBLL.ValidaConfigComunicacao() = False Then
 
                 NotificacaoSistema(0, "Verificando a comunicação com o servidor", enuNotificacaoSistema.Informacao)
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\configurando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "configurando.ico")
                 verificacaoTimer.Enabled = False
 
                 NotificacaoSistema(0, "Configurar a Comunicação com o servidor", enuNotificacaoSistema.Informacao)
@@ -159,7 +159,7 @@ Partial Public Class MonitorNfe
                 If objConfigComuBLL.ValidaConfigComunicacao() = False Then
 
                     NotificacaoSistema(0, "É obrigatório verificar a comunicação com o servidor", enuNotificacaoSistema.Aviso)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\aviso.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "aviso.ico")
 
                     objLogSistemaInfo.ID = 1146
                     objLogSistemaInfo.Hora = Date.Now.ToLongTimeString
@@ -200,7 +200,7 @@ Partial Public Class MonitorNfe
             If objConfigCertDigBLL.ValidaConfigCertificado() = False Then
 
                 NotificacaoSistema(0, "Verificando o Certificado Digital", enuNotificacaoSistema.Informacao)
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\configurando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "configurando.ico")
                 verificacaoTimer.Enabled = False
 
                 NotificacaoSistema(0, "Configurar o Certificado Digital", enuNotificacaoSistema.Informacao)
@@ -214,7 +214,7 @@ Partial Public Class MonitorNfe
                 If objConfigCertDigBLL.ValidaConfigCertificado() = False Then
 
                     NotificacaoSistema(0, "É obrigatório configurar o certificado digital", enuNotificacaoSistema.Aviso)
-                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\aviso.ico")
+                    msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "aviso.ico")
 
                     objLogSistemaInfo.ID = 1105
                     objLogSistemaInfo.Hora = Date.Now.ToLongTimeString
@@ -252,7 +252,7 @@ Partial Public Class MonitorNfe
 
             Dim vstrDiretorio As String
 
-            vstrDiretorio = My.Application.Info.DirectoryPath & "\Schemas\"
+            vstrDiretorio = My.Application.Info.DirectoryPath & Path.DirectorySeparatorChar & "Schemas" & Path.DirectorySeparatorChar
             ' pstrtpAmb is a String compared with the number 1, so it is converted to a number
             ' first. "1" selects Producao, any other number selects Homologacao, and a non-numeric
             ' value throws. Example: tpAmb "1" and version "4.00" give <exe
@@ -260,7 +260,7 @@ Partial Public Class MonitorNfe
             If pstrtpAmb = 1 Then : vstrDiretorio = vstrDiretorio & "Producao"
             Else : vstrDiretorio = vstrDiretorio & "Homologacao" : End If
 
-            vstrDiretorio = vstrDiretorio & "\" & pstrVersao
+            vstrDiretorio = vstrDiretorio & Path.DirectorySeparatorChar & pstrVersao
 
             Return vstrDiretorio
 
@@ -280,7 +280,7 @@ Partial Public Class MonitorNfe
 
             Dim vstrDiretorio As String
 
-            vstrDiretorio = My.Application.Info.DirectoryPath & "\Schemas\ManifestacaoDestinatario\"
+            vstrDiretorio = My.Application.Info.DirectoryPath & Path.DirectorySeparatorChar & "Schemas" & Path.DirectorySeparatorChar & "ManifestacaoDestinatario" & Path.DirectorySeparatorChar
             If pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.ConsultaNFDest Or pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.DownloadNFe Then : vstrDiretorio = vstrDiretorio & "NFeDistDFe"
             ElseIf pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.EventoManifestaDestinat Then : vstrDiretorio = vstrDiretorio & "EventoManifestaDestinat"
             End If
@@ -304,7 +304,7 @@ Partial Public Class MonitorNfe
 
             Dim vstrDiretorio As String
 
-            vstrDiretorio = My.Application.Info.DirectoryPath & "\Schemas\CTe\"
+            vstrDiretorio = My.Application.Info.DirectoryPath & Path.DirectorySeparatorChar & "Schemas" & Path.DirectorySeparatorChar & "CTe" & Path.DirectorySeparatorChar
             If pTipoCTe = enuTipoCTe.ComprovanteEntrega Then : vstrDiretorio = vstrDiretorio & "CTeDistDFe"
             ElseIf pTipoCTe = enuTipoCTe.Desacordo Then : vstrDiretorio = vstrDiretorio & "CTe"
             End If
@@ -436,7 +436,7 @@ Partial Public Class MonitorNfe
             ' overlap through this method.
             If Gerenciadorbw.IsBusy = False Then
                 NotificacaoSistema(1000, "Buscando as configurações do SollaVia Service", enuNotificacaoSistema.Informacao)
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\buscando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "buscando.ico")
 
                 ' The Tag is set before the checks, so it reads "Ativo" even when a check stops
                 ' startup. StatusNotificacao relies on the Tag being set here first.
@@ -461,7 +461,7 @@ Partial Public Class MonitorNfe
                 StatusNotificacao()
 
                 NotificacaoSistema(1000, "Configurações do SollaVia Service ativada com sucesso", enuNotificacaoSistema.Informacao)
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\iniciar.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar.ico")
 
                 'Chama o Background que ira monitorar os arquivos
                 Gerenciadorbw.RunWorkerAsync()
@@ -516,7 +516,7 @@ Partial Public Class MonitorNfe
             Catch ex As Exception
                 ' A reprocessing failure marks the icon as an error and aborts the whole pass
                 ' before new files are read.
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\erro.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "erro.ico")
                 Throw New Exception(ex.Message)
             End Try
 
@@ -534,11 +534,11 @@ Partial Public Class MonitorNfe
             ' pass ends quietly with the icon left on "buscando" or whatever it showed before.
             If Directory.Exists(objConfigDirInfo.diretorio_saida) Then
 
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\processando.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando.ico")
 
                 'Cria o Diretório de Envio caso não exista
-                If Directory.Exists(Directory.GetCurrentDirectory & "\envio") = False Then
-                    Directory.CreateDirectory(Directory.GetCurrentDirectory & "\envio")
+                If Directory.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio") = False Then
+                    Directory.CreateDirectory(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio")
                 End If
 
                 'Caso tenha algum e-mail ainda para ser enviado
@@ -546,7 +546,7 @@ Partial Public Class MonitorNfe
                 objEmailBLL.IncluirEmail()
 
                 'Agora faz os processos de conversão
-                Dim arquivos As String() = Directory.GetFiles(Directory.GetCurrentDirectory & "\envio", "*.notasfiscais", SearchOption.TopDirectoryOnly)
+                Dim arquivos As String() = Directory.GetFiles(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio", "*.notasfiscais", SearchOption.TopDirectoryOnly)
 
                 For Each nomeArquivo As String In arquivos
 
@@ -575,7 +575,7 @@ Partial Public Class MonitorNfe
                         Dim versaoNotaFiscal As String = objNotaFiscalInfo.A_Versao.ToString(CultureInfo.InvariantCulture)
 
                         'Verifica se o arquivo SCHEMAS(XSD) existe do emissor da NF-e
-                        If File.Exists(RetornaDiretorioSchemas(objNotaFiscalInfo.B_tpAmb, versaoNotaFiscal) & "\nfe_v" & versaoNotaFiscal & ".xsd") Then
+                        If File.Exists(RetornaDiretorioSchemas(objNotaFiscalInfo.B_tpAmb, versaoNotaFiscal) & Path.DirectorySeparatorChar & "nfe_v" & versaoNotaFiscal & ".xsd") Then
 
                             ' Both strings start empty and are handed on to every later step:
                             ' conversion, signing, submission and storing.
@@ -622,7 +622,7 @@ Partial Public Class MonitorNfe
 
                         Else
                             LogNFe(Path.GetFileNameWithoutExtension(nomeArquivo), objNotaFiscalInfo.B_nNF, objNotaFiscalInfo.B_serie, "1", enuTipoLogNFe.ErroConvertidoXML)
-                            Throw New Exception("O arquivo [" & RetornaDiretorioSchemas(objNotaFiscalInfo.B_tpAmb, versaoNotaFiscal) & "\nfe_v" & versaoNotaFiscal & ".xsd] não existe!")
+                            Throw New Exception("O arquivo [" & RetornaDiretorioSchemas(objNotaFiscalInfo.B_tpAmb, versaoNotaFiscal) & Path.DirectorySeparatorChar & "nfe_v" & versaoNotaFiscal & ".xsd] não existe!")
                         End If
 
                     Catch ex As Exception
@@ -642,7 +642,7 @@ Partial Public Class MonitorNfe
                 '------------------------------------------------------------------------------
                 '------------------------------------------------------------------------------
 
-                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\iniciar.ico")
+                msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar.ico")
 
             End If
 
@@ -650,7 +650,7 @@ Partial Public Class MonitorNfe
             ' The error is shown and the icon set before rethrowing, so the caller still has to
             ' handle the exception.
             NotificacaoSistema(0, ex.Message, enuNotificacaoSistema.Erro)
-            msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & "\Resources\erro.ico")
+            msgNotifyIcon.Icon = New System.Drawing.Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "erro.ico")
             Throw New Exception(ex.Message)
 
         End Try

@@ -24,7 +24,7 @@ Partial Public Class MonitorNfe
                     ' The icon file is loaded from a Resources folder under the current working
                     ' directory, so the path depends on where the process was started rather than
                     ' on the executable's folder.
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     ' Replace removes every "NFe" in the key, so a key stored as "NFe" followed by
                     ' digits is shown as the digits alone. The stripped text is used only in the
@@ -49,7 +49,7 @@ Partial Public Class MonitorNfe
 
                     ' This reset runs only after a successful send. If the call above throws, the
                     ' icon keeps showing the processing state.
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory() & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     ' Rethrowing here ends the loop and, through the outer handler, the whole
@@ -72,7 +72,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To RetornoNFe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Buscando retorno da NF-e da Chave" & " [" & RetornoNFe(i).chave_nfe.Replace("NFe", String.Empty) & "]" & " o Nro de Nota Fiscal" & " [" & RetornoNFe(i).nota_fiscal.ToString & "]" & " - Série" & " [" & RetornoNFe(i).nf_serie.ToString & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     RetornoXMLWebService(Path.GetFileNameWithoutExtension(RetornoNFe(i).arquivo),
@@ -88,7 +88,7 @@ Partial Public Class MonitorNfe
                                          RetornoNFe(i).recibo_envio,
                                          RetornoNFe(i).id_xml_receita, RetornoNFe(i).modelo)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Throw New Exception(ex.Message)
@@ -107,7 +107,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Cancelamento.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando cancelamento da NF-e da Chave" & " [" & Cancelamento(i).chave_nfe.Replace("NFe", String.Empty) & "]" & " o Nro de Nota Fiscal" & " [" & Cancelamento(i).nota_fiscal.ToString & "]" & " - Série" & " [" & Cancelamento(i).nf_serie.ToString & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     CancelamentoXMLWebService(Path.GetFileNameWithoutExtension(Cancelamento(i).arquivo),
@@ -124,7 +124,7 @@ Partial Public Class MonitorNfe
                                               Cancelamento(i).id_xml_receita, Cancelamento(i).modelo)
 
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     ' Marks this row of xml_receita as suspended before the error propagates. The
@@ -147,7 +147,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Inutilizacao.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando inutilização da NF-e da Nota Fiscal" & " [" & Inutilizacao(i).notainicial.ToString & " até " & Inutilizacao(i).notafinal.ToString & "]" & " - Série" & " [" & Inutilizacao(i).serie.ToString & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
 
@@ -167,7 +167,7 @@ Partial Public Class MonitorNfe
                                               Inutilizacao(i).id_xml_receita,
                                               CStr(Inutilizacao(i).modelo))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     InutilizacaoBLL.Suspende(enuTabelaSuspensao.xml_receita, Inutilizacao(i).id_xml_receita)
@@ -187,7 +187,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To CartaCorrecao.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando carta de correção da NF-e da Chave" & " [" & CartaCorrecao(i).chave_nfe.Replace("NFe", String.Empty) & "]" & " o Nro de Nota Fiscal" & " [" & CartaCorrecao(i).nota_fiscal.ToString & "]" & " - Série" & " [" & CartaCorrecao(i).nf_serie.ToString & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
 
@@ -204,7 +204,7 @@ Partial Public Class MonitorNfe
                                                CartaCorrecao(i).recibo_envio,
                                                CartaCorrecao(i).id_xml_receita, CartaCorrecao(i).modelo)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     CartaCorrecaoBLL.Suspende(enuTabelaSuspensao.xml_receita, CartaCorrecao(i).id_xml_receita)
@@ -227,7 +227,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To ConsultaNFDest.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando a Consulta da Manifestação do Destinatário" & " [" & ConsultaNFDest(i).arquivo & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
 
@@ -241,7 +241,7 @@ Partial Public Class MonitorNfe
                                                           ConsultaNFDest(i).contingencia,
                                                           ConsultaNFDest(i).id_nfeconsultadest, ConsultaNFDest(i).modelo, False)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     ' Recipient consultations are suspended in nfe_consulta_dest by
@@ -264,7 +264,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To EventoManifestaDestinat.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando o Evento da Manifestação do Destinatário" & " [" & EventoManifestaDestinat(i).arquivo & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     ManifestacaoDestinatarioXMLWebService(enuTipoManifestacaoDestinatario.EventoManifestaDestinat,
@@ -275,7 +275,7 @@ Partial Public Class MonitorNfe
                                                           EventoManifestaDestinat(i).contingencia,
                                                           EventoManifestaDestinat(i).id_nferecepcaoevento, EventoManifestaDestinat(i).modelo, EventoManifestaDestinat(i).jamanifestada)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     EventoManifestaDestinatBLL.Suspende(enuTabelaSuspensao.nferecepcaoevento, EventoManifestaDestinat(i).id_nferecepcaoevento)
@@ -295,7 +295,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To DownloadNFe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando solicitação de download da Manifestação do Destinatário" & " [" & DownloadNFe(i).arquivo & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
 
@@ -307,7 +307,7 @@ Partial Public Class MonitorNfe
                                                           DownloadNFe(i).contingencia,
                                                           DownloadNFe(i).id_manifestacaodestinario, DownloadNFe(i).modelo, DownloadNFe(i).jamanifestada)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     ' A failed download request rethrows without marking its row, so the same
@@ -329,7 +329,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To ComprovanteEntregaCTe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando a Consulta de Comprovantes de Entrega de CT-e" & " [" & ComprovanteEntregaCTe(i).Arquivo & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     ' CT-e items go through EnviaCTe with the environment converted to text by
@@ -342,7 +342,7 @@ Partial Public Class MonitorNfe
                              CStr(ComprovanteEntregaCTe(i).Ambiente),
                              ComprovanteEntregaCTe(i).Id_CTeComprovanteEntrega)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     ' Delivery receipts and disagreements each use their own suspension table,
@@ -364,7 +364,7 @@ Partial Public Class MonitorNfe
 
             For i = 0 To DesacordoCTe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Enviando o Desacordo de CT-e" & " [" & DesacordoCTe(i).Arquivo & "]" & " na Receita Federal do Brasil.", enuNotificacaoSistema.Informacao)
                     EnviaCTe(enuTipoCTe.Desacordo,
@@ -374,7 +374,7 @@ Partial Public Class MonitorNfe
                              CStr(DesacordoCTe(i).Ambiente),
                              DesacordoCTe(i).Id_CTeDesacordo)
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     DesacordoCTeBLL.Suspende(enuTabelaSuspensao.CTeDesacordo, DesacordoCTe(i).Id_CTeDesacordo)
@@ -398,12 +398,12 @@ Partial Public Class MonitorNfe
             ' method.
             For i = 0 To Importacao.NFe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Importando arquivo" & " [" & Importacao.NFe(i).Arquivo & "]", enuNotificacaoSistema.Informacao)
                     ArquivoXMLImportacao(Importacao.NFe(i))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Dim LogInfo As New LogSistemaInfo
@@ -425,12 +425,12 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Importacao.CFe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Importando arquivo" & " [" & Importacao.CFe(i).Arquivo & "]", enuNotificacaoSistema.Informacao)
                     ArquivoXMLImportacao(Importacao.CFe(i))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Dim LogInfo As New LogSistemaInfo
@@ -447,12 +447,12 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Importacao.CTe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Importando arquivo" & " [" & Importacao.CTe(i).Arquivo & "]", enuNotificacaoSistema.Informacao)
                     ArquivoXMLImportacao(Importacao.CTe(i))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Dim LogInfo As New LogSistemaInfo
@@ -469,12 +469,12 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Importacao.CCe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Importando arquivo" & " [" & Importacao.CCe(i).Arquivo & "]", enuNotificacaoSistema.Informacao)
                     ArquivoXMLImportacao(Importacao.CCe(i))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Dim LogInfo As New LogSistemaInfo
@@ -491,12 +491,12 @@ Partial Public Class MonitorNfe
 
             For i = 0 To Importacao.NFSe.Count - 1
                 Try
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "processando" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "processando" & ".ico")
 
                     NotificacaoSistema(1000, "Importando arquivo" & " [" & Importacao.NFSe(i).Arquivo & "]", enuNotificacaoSistema.Informacao)
                     ArquivoXMLImportacao(Importacao.NFSe(i))
 
-                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & "\Resources\" & "iniciar" & ".ico")
+                    msgNotifyIcon.Icon = New Icon(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "Resources" & Path.DirectorySeparatorChar & "iniciar" & ".ico")
 
                 Catch ex As Exception
                     Dim LogInfo As New LogSistemaInfo

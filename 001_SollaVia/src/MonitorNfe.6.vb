@@ -140,10 +140,10 @@ Partial Public Class MonitorNfe
 
             NotificacaoSistema(1000, "Convertendo a Nota Fiscal [" & Convert.ToString(pNotaFiscal.B_nNF) & "] - Série [" & Convert.ToString(pNotaFiscal.B_serie) & "] para XML", enuNotificacaoSistema.Informacao)
 
-            ' The schema path is the schema folder plus "\nfe_v", the version and ".xsd". The key
+            ' The schema path is the schema folder plus the separator, "nfe_v", the version and ".xsd". The key
             ' and the series folder are passed ByRef, so the values left in them here are the ones
             ' used later for signing and sending.
-            bllNotaFiscalXml.ConverteTXTtoXML(pNotaFiscal, pdiretorio, pstrDiretorioSchemas & "\nfe_v" & pstrVersao & ".xsd", pstrIdChaveNFe, pstrDiretorioSerieNota)
+            bllNotaFiscalXml.ConverteTXTtoXML(pNotaFiscal, pdiretorio, pstrDiretorioSchemas & Path.DirectorySeparatorChar & "nfe_v" & pstrVersao & ".xsd", pstrIdChaveNFe, pstrDiretorioSerieNota)
 
             LogNFe(Path.GetFileNameWithoutExtension(pstrArq), pNotaFiscal.B_nNF, pNotaFiscal.B_serie, "1", enuTipoLogNFe.OKConvertidoXML)
 
@@ -289,7 +289,7 @@ Partial Public Class MonitorNfe
             Dim stLogXML As New LogXMLInfo
             'Validação do schema do XML gerado
 
-            stLogXML.LogsValidacao = bllLogXML.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-nfe.xml", pstrDiretorioSchemas & "\enviNFe_v" & pstrVersao & ".xsd", EnumModeloDocumento.modelo_nfe)
+            stLogXML.LogsValidacao = bllLogXML.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-nfe.xml", pstrDiretorioSchemas & Path.DirectorySeparatorChar & "enviNFe_v" & pstrVersao & ".xsd", EnumModeloDocumento.modelo_nfe)
 
             ' A False result means the schema check found errors; GeraXMLValidacaoSchema writes
             ' its output to the validation folder.
@@ -315,7 +315,7 @@ Partial Public Class MonitorNfe
             If RalvatraInfo.visualizardanfe_antes_enviorfb Then
                 ' When preview is enabled, the user sees the DANFE for the signed file before
                 ' anything is sent and can cancel the send.
-                If Not VisualizacaoDanfe(enuDanfe.NFe, True, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-nfe.xml", pintNotaFiscal, pintSerie) Then
+                If Not VisualizacaoDanfe(enuDanfe.NFe, True, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-nfe.xml", pintNotaFiscal, pintSerie) Then
                     NotificacaoSistema(1000, "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] abortado pelo usuário o envio para a Receita Federal", enuNotificacaoSistema.Aviso)
 
                     LogNFe(Path.GetFileNameWithoutExtension(pstrArq), pintNotaFiscal, pintSerie, pstrWebService, enuTipoLogNFe.ErroEnviadoRFB)

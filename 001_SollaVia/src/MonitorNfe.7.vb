@@ -90,13 +90,13 @@ Partial Public Class MonitorNfe
                     ' "C:\NFe", folder "001", key "NFeX" and version "V" give
                     ' "C:\NFe\001\NFeX_vV-procNFe.xml".
                     If pdiretorio.criapasta_entrada = 1 Then
-                        strArqDanfe = pdiretorio.diretorio_entrada & "\" & pstrDiretorioSerieNota
+                        strArqDanfe = pdiretorio.diretorio_entrada & Path.DirectorySeparatorChar & pstrDiretorioSerieNota
                     Else
                         strArqDanfe = pdiretorio.diretorio_entrada
                     End If
 
                     'carrega o arquivo da NFe (Danfe) e envia para ser gerado o Danfe
-                    strArqDanfe = strArqDanfe & "\" & pstrIdChaveNFe & "_v" & pstrVersao & "-procNFe.xml"
+                    strArqDanfe = strArqDanfe & Path.DirectorySeparatorChar & pstrIdChaveNFe & "_v" & pstrVersao & "-procNFe.xml"
 
                     ' The email goes out only when the DANFE was generated. If generation fails,
                     ' no email is sent and no notification is raised from here.
@@ -145,15 +145,15 @@ Partial Public Class MonitorNfe
                 logBLL.BancoDados(logInfo)
             ElseIf Convert.ToInt32(strRetWebService) >= 201 Then 'retorno REJEICAO
                 If strRetWebService = "204" Or strRetWebService = "539" Then 'nota já emitida antes - chave repetida ou não válida
-                    If System.IO.File.Exists(pdiretorio.diretorio_comunicacao & "\" & _
-                                            pstrDiretorioSerieNota & "\" & _
+                    If System.IO.File.Exists(pdiretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & _
+                                            pstrDiretorioSerieNota & Path.DirectorySeparatorChar & _
                                             pstrIdChaveNFe & "-pro-rec-ret.xml") = True Then
                         'verificar qual é o número do recibo original e fazer o comando p/ ir buscar o retorno autorizado da NF
                         Dim dseArquivo As New DataSet
                         ' The stored reply must contain an "infProt" table with at least one row.
                         ' A missing table or row throws and ends in the Catch.
-                        dseArquivo.ReadXml(pdiretorio.diretorio_comunicacao & "\" & _
-                                            pstrDiretorioSerieNota & "\" & _
+                        dseArquivo.ReadXml(pdiretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & _
+                                            pstrDiretorioSerieNota & Path.DirectorySeparatorChar & _
                                             pstrIdChaveNFe & "-pro-rec-ret.xml")
                         'neste ponto é verificado se comunicação feita é com o ambiente estadual ou nacional
                         pstrtpAmb = dseArquivo.Tables("infProt").Rows(0)("tpAmb").ToString
@@ -356,13 +356,13 @@ Partial Public Class MonitorNfe
                 Dim strArqDanfe As String = String.Empty 'string onde será carregada o arquivo da NFe (Danfe)
 
                 If pdiretorio.criapasta_entrada = 1 Then
-                    strArqDanfe = pdiretorio.diretorio_entrada & "\" & pstrDiretorioSerieNota
+                    strArqDanfe = pdiretorio.diretorio_entrada & Path.DirectorySeparatorChar & pstrDiretorioSerieNota
                 Else
                     strArqDanfe = pdiretorio.diretorio_entrada
                 End If
                 ' Unlike the invoice file, the cancellation file name uses a fixed "_v1.00" rather
                 ' than pstrVersao.
-                strArqDanfe = strArqDanfe & "\" & pstrIdChaveNFe & "_v1.00-procCancNFe.xml"
+                strArqDanfe = strArqDanfe & Path.DirectorySeparatorChar & pstrIdChaveNFe & "_v1.00-procCancNFe.xml"
                 ' This runs before the success entries are written to history and database. If it
                 ' throws, those entries are skipped and the Catch records the case under 1107.
                 EnviarEmail(enuDanfe.Cancelamento, strArqDanfe, pintNotaFiscal, pintSerie)

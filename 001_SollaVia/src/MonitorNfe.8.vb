@@ -33,7 +33,7 @@ Partial Public Class MonitorNfe
             ' and returns without sending.
             If RalvatraInfo.visualizardanfe_antes_enviorfb Then
                 'Abre a Janela CCÊ para o Usuário finalizar o envio do documento
-                If Not VisualizacaoDanfe(enuDanfe.CCe, True, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-car.xml", pintNotaFiscal, pintSerie) Then
+                If Not VisualizacaoDanfe(enuDanfe.CCe, True, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-car.xml", pintNotaFiscal, pintSerie) Then
                     Dim objDanfeCCeBLL As New DanfeCCeBLL
 
                     ' The letter is suspended by access key plus the receipt XML id, so both must
@@ -71,11 +71,11 @@ Partial Public Class MonitorNfe
                 ' "C:\e\001\K_v1.00-procEventoNFe.xml". Any other value reads
                 ' "C:\e\K_v1.00-procEventoNFe.xml".
                 If (pdiretorio.criapasta_entrada = 1) Then
-                    stdrDanfeEMail = pdiretorio.diretorio_entrada & "\" & pstrDiretorioSerieNota
+                    stdrDanfeEMail = pdiretorio.diretorio_entrada & Path.DirectorySeparatorChar & pstrDiretorioSerieNota
                 Else
                     stdrDanfeEMail = pdiretorio.diretorio_entrada
                 End If
-                stdrDanfeEMail = stdrDanfeEMail & "\" & pstrIdChaveNFe & "_v1.00-procEventoNFe.xml"
+                stdrDanfeEMail = stdrDanfeEMail & Path.DirectorySeparatorChar & pstrIdChaveNFe & "_v1.00-procEventoNFe.xml"
 
                 ' The e-mail is sent only when the render succeeds. A failed render skips it
                 ' silently, and the letter is still reported as registered below.
@@ -210,7 +210,7 @@ Partial Public Class MonitorNfe
             If pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.ConsultaNFDest Then
                 ' The query and the download both validate against distDFeInt_v1.01.xsd. Only the
                 ' schema folder differs, and it is chosen by operation type.
-                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.ConsultaNFDest) & "\distDFeInt_v1.01.xsd", EnumModeloDocumento.NFe)
+                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.ConsultaNFDest) & Path.DirectorySeparatorChar & "distDFeInt_v1.01.xsd", EnumModeloDocumento.NFe)
 
                 'Gera XML de Validação de Schema
                 If Not objLogXMLBLL.GeraXMLValidacaoSchema(pdiretorio.diretorio_validacao, objLogXMLInfo, pstrArq, pstrDiretorio) Then
@@ -291,7 +291,7 @@ Partial Public Class MonitorNfe
                     Exit Sub
                 End If
             ElseIf pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.EventoManifestaDestinat Then
-                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.EventoManifestaDestinat) & "\envConfRecebto_v1.00.xsd", EnumModeloDocumento.NFe)
+                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.EventoManifestaDestinat) & Path.DirectorySeparatorChar & "envConfRecebto_v1.00.xsd", EnumModeloDocumento.NFe)
 
                 'Gera XML de Validação de Schema
                 If Not objLogXMLBLL.GeraXMLValidacaoSchema(pdiretorio.diretorio_validacao, objLogXMLInfo, pstrArq, pstrDiretorio) Then
@@ -378,7 +378,7 @@ Partial Public Class MonitorNfe
                 End If
             ElseIf pTipoManifestacaoDestinatario = enuTipoManifestacaoDestinatario.DownloadNFe Then
 
-                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.DownloadNFe) & "\distDFeInt_v1.01.xsd", EnumModeloDocumento.NFe)
+                objLogXMLInfo.LogsValidacao = objLogXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoManifestacaoDestinatario.DownloadNFe) & Path.DirectorySeparatorChar & "distDFeInt_v1.01.xsd", EnumModeloDocumento.NFe)
 
                 'Gera XML de Validação de Schema
                 If Not objLogXMLBLL.GeraXMLValidacaoSchema(pdiretorio.diretorio_validacao, objLogXMLInfo, pstrArq, pstrDiretorio) Then

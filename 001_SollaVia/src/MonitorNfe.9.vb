@@ -58,7 +58,7 @@ Partial Public Class MonitorNfe
                 ' The file checked is the signed copy in diretorio_xmlassinado\pstrDiretorio,
                 ' named pstrArq with ".xml" appended. pstrArq is therefore passed without an
                 ' extension.
-                _logXMLInfo.LogsValidacao = _logXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoCTe.ComprovanteEntrega) & "\" & "distDFeInt_v1.00.xsd", EnumModeloDocumento.NFSe)
+                _logXMLInfo.LogsValidacao = _logXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoCTe.ComprovanteEntrega) & Path.DirectorySeparatorChar & "distDFeInt_v1.00.xsd", EnumModeloDocumento.NFSe)
                 If Not _logXMLBLL.GeraXMLValidacaoSchema(pdiretorio.diretorio_validacao, _logXMLInfo, pstrArq, pstrDiretorio) Then
                     LogNFe(pstrArq, 0, 0, "1", enuTipoLogNFe.ErroValidacaoRFB)
                     NotificacaoSistema(1000, "Solicitação de Consulta de Comprovante de Entrega CT-e [" & pstrArq & "] com erro de validação", enuNotificacaoSistema.Aviso)
@@ -125,7 +125,7 @@ Partial Public Class MonitorNfe
                     End If
                 End If
             ElseIf pTipoCte = enuTipoCTe.Desacordo Then
-                _logXMLInfo.LogsValidacao = _logXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoCTe.Desacordo) & "\" & "eventoCTe_v3.00.xsd", EnumModeloDocumento.NFSe)
+                _logXMLInfo.LogsValidacao = _logXMLBLL.ValidarXML(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArq & ".xml", RetornaDiretorioSchemas(enuTipoCTe.Desacordo) & Path.DirectorySeparatorChar & "eventoCTe_v3.00.xsd", EnumModeloDocumento.NFSe)
                 If Not _logXMLBLL.GeraXMLValidacaoSchema(pdiretorio.diretorio_validacao, _logXMLInfo, pstrArq, pstrDiretorio) Then
                     LogNFe(pstrArq, 0, 0, "1", enuTipoLogNFe.ErroValidacaoRFB)
                     NotificacaoSistema(1000, "Solicitação de Envio de Evento de Desacordo de CT-e [" & pstrArq & "] com erro de validação", enuNotificacaoSistema.Aviso)
@@ -450,22 +450,22 @@ Partial Public Class MonitorNfe
             ' A three-letter extension in the search pattern also matches longer extensions that
             ' start with it. A file ending in .txtx is therefore picked up and copied under a .txt
             ' name.
-            _strArquivos = Directory.GetFiles(pdiretorio.diretorio_saida, "emailsdestinatarios*.txt", SearchOption.TopDirectoryOnly)
+            _strArquivos = Directory.GetFiles(pdiretorio.diretorio_saida, "emailsdestinatarios*.txt", SearchOption.TopDirectoryOnly).Union(Directory.GetFiles(pdiretorio.diretorio_saida, "emailsdestinatarios*.TXT", SearchOption.TopDirectoryOnly)).ToArray
             For Each strArquivo In _strArquivos
                 Try
 
-                    If Not Directory.Exists(Directory.GetCurrentDirectory & "\envio") Then
-                        Directory.CreateDirectory(Directory.GetCurrentDirectory & "\envio")
+                    If Not Directory.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio") Then
+                        Directory.CreateDirectory(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio")
                     End If
 
                     ' File.Copy without the overwrite flag throws IOException when the target
                     ' exists. An earlier copy with the same name is therefore deleted first, and
                     ' the newest file wins.
-                    If File.Exists(Directory.GetCurrentDirectory & "\envio\" & Path.GetFileNameWithoutExtension(strArquivo) & ".txt") Then
-                        File.Delete(Directory.GetCurrentDirectory & "\envio\" & Path.GetFileNameWithoutExtension(strArquivo) & ".txt")
+                    If File.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(strArquivo) & ".txt") Then
+                        File.Delete(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(strArquivo) & ".txt")
                     End If
 
-                    File.Copy(strArquivo, Directory.GetCurrentDirectory & "\envio\" & Path.GetFileNameWithoutExtension(strArquivo) & ".txt")
+                    File.Copy(strArquivo, Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "envio" & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(strArquivo) & ".txt")
 
                     Dim _logInfo As LogSistemaInfo = New LogSistemaInfo
                     Dim _logBLL As LogSistemaBLL = New LogSistemaBLL

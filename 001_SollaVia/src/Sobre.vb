@@ -13,7 +13,7 @@ Public Class Sobre
 
         ' The date shown is the exe's last-write time, so copying the file changes it; a renamed
         ' or missing exe shows the 1601 default.
-        compiladoLabel.Text = File.GetLastWriteTime(My.Application.Info.DirectoryPath + "\SollaVia.exe").ToString
+        compiladoLabel.Text = File.GetLastWriteTime(My.Application.Info.DirectoryPath + Path.DirectorySeparatorChar + "SollaVia.exe").ToString
     End Sub
 
 End Class

@@ -25,7 +25,7 @@ Public Class EmailBLL
         Dim objListaEmailItem As Modelos.ListaEmail
 
         Try
-            For Each arquivo As String In IO.Directory.GetFiles(IO.Directory.GetCurrentDirectory & "\envio", "emailsdestinatarios*.txt", IO.SearchOption.TopDirectoryOnly)
+            For Each arquivo As String In IO.Directory.GetFiles(IO.Directory.GetCurrentDirectory & IO.Path.DirectorySeparatorChar & "envio", "emailsdestinatarios*.txt", IO.SearchOption.TopDirectoryOnly)
                 Dim rdrArquivo As New IO.StreamReader(arquivo)
                 Dim strLinha As String
 

@@ -98,8 +98,8 @@ Partial Public Class NotaFiscalXmlBLL
 
 
             ' Diretório de XML sem assinar
-            If (Directory.Exists(pDiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -108,8 +108,8 @@ Partial Public Class NotaFiscalXmlBLL
             End If
 
             ' Diretório de XML assinados
-            If (Directory.Exists(pDiretorio.diretorio_xmlassinado + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_xmlassinado + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_xmlassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_xmlassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -118,8 +118,8 @@ Partial Public Class NotaFiscalXmlBLL
             End If
 
             ' Diretório de Validação
-            If (Directory.Exists(pDiretorio.diretorio_validacao + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_validacao + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_validacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_validacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -128,8 +128,8 @@ Partial Public Class NotaFiscalXmlBLL
             End If
 
             ' Diretório de Comunicação
-            If (Directory.Exists(pDiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -138,8 +138,8 @@ Partial Public Class NotaFiscalXmlBLL
             End If
 
             ' Diretório de Envio
-            If (Directory.Exists(pDiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -148,8 +148,8 @@ Partial Public Class NotaFiscalXmlBLL
             End If
 
             ' Diretório de Entrada
-            If (Directory.Exists(pDiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota)) Then
-                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
+            If (Directory.Exists(pDiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)) Then
+                strVetorArquivos = Directory.GetFiles(pDiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, "*.*", SearchOption.TopDirectoryOnly)
 
                 For Each strArquivo In strVetorArquivos
                     File.Delete(strArquivo)
@@ -685,12 +685,12 @@ Partial Public Class NotaFiscalXmlBLL
 
         ' Verifica se o diretório para a série e nota fiscal existe e monta o arquivo no
         ' formato padrão da SEFAZ
-        If Not Directory.Exists(pstrDiretorio + "\" + pstrDiretorioSerieNota) Then
-            Directory.CreateDirectory(pstrDiretorio + "\" + pstrDiretorioSerieNota)
+        If Not Directory.Exists(pstrDiretorio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+            Directory.CreateDirectory(pstrDiretorio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
         End If
         ' The file name is the infNFe Id plus "-nfe.xml", inside the series and note folder
         ' under the directory passed in.
-        Dim strNomeArquivoXML As String = pstrDiretorio + "\" + pstrDiretorioSerieNota + "\" + pdsNFe.Tables("infNFe").Rows(0)("Id") + "-nfe.xml"
+        Dim strNomeArquivoXML As String = pstrDiretorio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pdsNFe.Tables("infNFe").Rows(0)("Id") + "-nfe.xml"
         ' new UTF8Encoding() writes no byte order mark. Formatting.None adds no indentation,
         ' so the file keeps only the whitespace already in the document.
         Dim xmlTexto As New XmlTextWriter(strNomeArquivoXML, New UTF8Encoding())

@@ -22,7 +22,7 @@ Public Class WebServiceBLL
             ' diretorio_xmlassinado "C:\xml" and series folder "1", the key K gives
             ' "C:\xml\1\K-nfe.xml". No separator is trimmed, so settings ending in "\" give a
             ' doubled backslash.
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-nfe.xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-nfe.xml")
             Return obj.EnvioXMLWebService(pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrVersao, pstrtpAmb, pintUF, pstrWebService, pstrnRec, pintIdXmlReceita, pstrModeloNF)
         Catch ex As Exception
             ' Rethrowing as a new Exception with only the message drops the original type,
@@ -37,7 +37,7 @@ Public Class WebServiceBLL
             ' Unlike the other checks, this one looks in diretorio_comunicacao, for the
             ' "-env-lot-ret.xml" file written by the sending step. So sending must have run
             ' first for the same series folder and key.
-            Validar(pdiretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml")
+            Validar(pdiretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml")
             Return obj.RetornoEnvioXMLWebService(pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrVersao, pstrtpAmb, pintUF, pstrWebService, pstrnRec, pintIdXmlReceita, pstrModeloNF)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -48,7 +48,7 @@ Public Class WebServiceBLL
         Try
             ' Voiding checks "<key>.xml" with no suffix, so pstrIdChaveNFe here must already
             ' be the full file name stem.
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrIdChaveNFe & ".xml")
             Return obj.InutilizacaoXMLWebService(pdiretorio, pstrDiretorio, pstrIdChaveNFe, pstrVersao, pstrtpAmb, pintUF, pstrWebService, pstrnRec, pintIdXmlReceita, pstrModeloNF)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -59,7 +59,7 @@ Public Class WebServiceBLL
         Try
             ' Cancelling and correction each have their own suffix ("-can", "-car"), so they
             ' never collide with the "-nfe.xml" of the same key in one folder.
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-can.xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-can.xml")
             Return obj.CancelamentoXMLWebService(pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrVersao, pstrtpAmb, pintUF, pstrWebService, pstrnRec, pintIdXmlReceita, pstrModeloNF)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -68,7 +68,7 @@ Public Class WebServiceBLL
 
     Public Function CartaCorrecaoXMLWebService(pdiretorio As ConfigDiretorioInfo, pstrDiretorioSerieNota As String, pstrIdChaveNFe As String, pstrVersao As String, pstrtpAmb As String, pintUF As Integer, pstrWebService As String, pstrnRec As String, pintIdXmlReceita As Integer, pstrModeloNF As String) As String Implements IWebService.CartaCorrecaoXMLWebService
         Try
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-car.xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-car.xml")
             Return obj.CartaCorrecaoXMLWebService(pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrVersao, pstrtpAmb, pintUF, pstrWebService, pstrnRec, pintIdXmlReceita, pstrModeloNF)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -79,7 +79,7 @@ Public Class WebServiceBLL
         Try
             ' The recipient, delivery proof and dispute methods take the file name stem
             ' directly in pstrArquivo and add only ".xml".
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArquivo & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
             Return obj.ConsultaNFeManifestacaoDestinatarioXMLWebService(pdiretorio, pstrDiretorio, pstrArquivo, pstrtpAmb, pstrWebService, pintIdManifestacaoDestinatario, pblnJaManifestada)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -87,7 +87,7 @@ Public Class WebServiceBLL
     End Function
     Public Function DownloadNFeManifestacaoDestinatarioXMLWebService(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pstrtpAmb As String, pstrWebService As String, pintIdManifestacaoDestinatario As Integer, pstrModeloNF As String, pblnJaManifestada As Boolean) As String Implements IWebService.DownloadNFeManifestacaoDestinatarioXMLWebService
         Try
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArquivo & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
             Return obj.DownloadNFeManifestacaoDestinatarioXMLWebService(pdiretorio, pstrDiretorio, pstrArquivo, pstrtpAmb, pstrWebService, pintIdManifestacaoDestinatario, pstrModeloNF, pblnJaManifestada)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -96,7 +96,7 @@ Public Class WebServiceBLL
 
     Public Function ComprovanteEntregaCTe(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pstrtpAmb As String, pstrWebService As String, pintIdComprovanteEntrega As Integer) As String Implements IWebService.ComprovanteEntregaCTe
         Try
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArquivo & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
             Return obj.ComprovanteEntregaCTe(pdiretorio, pstrDiretorio, pstrArquivo, pstrtpAmb, pstrWebService, pintIdComprovanteEntrega)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -105,7 +105,7 @@ Public Class WebServiceBLL
 
     Public Function DesacordoCTe(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pstrtpAmb As String, pstrWebService As String, pintIdDesacordoCTe As Integer) As String Implements IWebService.DesacordoCTe
         Try
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArquivo & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
             Return obj.DesacordoCTe(pdiretorio, pstrDiretorio, pstrArquivo, pstrtpAmb, pstrWebService, pintIdDesacordoCTe)
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -114,7 +114,7 @@ Public Class WebServiceBLL
 
     Public Function RecepcaoEventoNFeManifestacaoDestinatarioXMLWebService(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pstrtpAmb As String, pstrWebService As String, pintIdManifestacaoDestinatario As Integer, pstrModeloNF As String, pblnJaManifestada As Boolean) As String Implements IWebService.RecepcaoEventoNFeManifestacaoDestinatarioXMLWebService
         Try
-            Validar(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorio & "\" & pstrArquivo & ".xml")
+            Validar(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorio & Path.DirectorySeparatorChar & pstrArquivo & ".xml")
             Return obj.RecepcaoEventoNFeManifestacaoDestinatarioXMLWebService(pdiretorio, pstrDiretorio, pstrArquivo, pstrtpAmb, pstrWebService, pintIdManifestacaoDestinatario, pstrModeloNF, pblnJaManifestada)
         Catch ex As Exception
             Throw New Exception(ex.Message)

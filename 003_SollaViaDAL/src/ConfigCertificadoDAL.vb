@@ -190,31 +190,31 @@ Public Class ConfigCertificadoDAL
 
             ' The search pattern is the exact file name, so at most one file matches. Overwriting
             ' means every run signs a fresh unsigned copy, not one that was already signed.
-            Dim filePaths As String() = Directory.GetFiles(pdiretorio.diretorio_xmlsemassinado & "\" & pstrDiretorioSerieNota, strArquivo, SearchOption.TopDirectoryOnly)
+            Dim filePaths As String() = Directory.GetFiles(pdiretorio.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota, strArquivo, SearchOption.TopDirectoryOnly)
 
-            If Not Directory.Exists(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
             For Each t As String In filePaths
-                File.Copy(t, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, True)
+                File.Copy(t, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, True)
             Next
 
-            xmlDocNFe.Load(pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo)
+            xmlDocNFe.Load(pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo)
 
             If pintTipoNFe = 0 Then 'NFe
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "NFe")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "NFe")
             ElseIf pintTipoNFe = 1 Then 'Cancelamento
                 ' Cancellation and correction files use a key in which every "NFe" becomes "ID".
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe.Replace("NFe", "ID"), pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "cancNFe")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe.Replace("NFe", "ID"), pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "cancNFe")
             ElseIf pintTipoNFe = 2 Then 'Inutilização
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "infInut")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "infInut")
             ElseIf pintTipoNFe = 3 Then 'Carta de Correção
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe.Replace("NFe", "ID"), pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "infEvento")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe.Replace("NFe", "ID"), pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "infEvento")
             ElseIf pintTipoNFe = 5 Then 'Cancelamento 
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "infEvento")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "infEvento")
             ElseIf pintTipoNFe = 8 Then 'Desacordo de CTe
-                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & "\" & pstrDiretorioSerieNota & "\" & strArquivo, "DesacordoCTe")
+                Me.Assinar(xmlDocNFe, pstrIdChaveNFe, pdiretorio.diretorio_xmlassinado & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & strArquivo, "DesacordoCTe")
             End If
         Catch ex As Exception
             Throw New System.Exception(ex.Message)

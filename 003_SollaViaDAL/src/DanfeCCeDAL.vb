@@ -224,7 +224,7 @@ Public Class DanfeCCeDAL : Implements IDanfeCCe
             Dim strPath As String = System.IO.Path.GetDirectoryName(pstrArquivoXML)
 
             ' For example, C:\x\cce.xml produces C:\x\cce.pdf.
-            pReport.ExportToPdf(strPath & "\" & strFileName & ".pdf", Nothing)
+            pReport.ExportToPdf(strPath & IO.Path.DirectorySeparatorChar & strFileName & ".pdf", Nothing)
 
         Catch ex As Exception
             ' Callers receive a plain Exception with only the message. The original type and stack

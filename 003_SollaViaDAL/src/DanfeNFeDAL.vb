@@ -203,7 +203,7 @@ Public Class DanfeNFeDAL
 
             ' The PDF is written next to the XML with the same base name. For example,
             ' C:\nfe\x.xml produces C:\nfe\x.pdf.
-            pReport.ExportToPdf(strDiretorioArq & "\" & strArquivoSemExtensao & ".pdf")
+            pReport.ExportToPdf(strDiretorioArq & Path.DirectorySeparatorChar & strArquivoSemExtensao & ".pdf")
 
         Catch ex As System.Exception
             ' The original exception type and stack trace are not kept; only the message survives.

@@ -176,8 +176,8 @@ Public Class DataBase
             ' overwritten.
             xmlDocument.LoadXml(pstrXML)
 
-            ' The directory is expected without a trailing separator; one backslash is added here.
-            Dim strArquivoXml As String = pstrDiretorio & "\" & pstrArquivoXml
+            ' The directory is expected without a trailing separator; one separator is added here.
+            Dim strArquivoXml As String = pstrDiretorio & IO.Path.DirectorySeparatorChar & pstrArquivoXml
             Dim wrtDocumentoXML As New XmlTextWriter(strArquivoXml, System.Text.Encoding.UTF8)
             ' Formatting.None writes the document without added indentation or line breaks.
             wrtDocumentoXML.Formatting = Formatting.None

@@ -32,7 +32,7 @@ Public Class ImportaXMLDAL
 
             ' The folder is listed again here, so the files seen are the ones AjustaArquivosXML
             ' left behind.
-            For Each FileName As String In My.Computer.FileSystem.GetFiles(SollaVia.Modelos.RalvatraInfo.diretorio_saida, FileIO.SearchOption.SearchTopLevelOnly, "*.xml")
+            For Each FileName As String In My.Computer.FileSystem.GetFiles(SollaVia.Modelos.RalvatraInfo.diretorio_saida, FileIO.SearchOption.SearchTopLevelOnly, "*.xml", "*.XML")
                 Dim dsXML As New System.Data.DataSet
 
                 If System.IO.File.Exists(FileName.ToString) Then
@@ -327,7 +327,7 @@ Public Class ImportaXMLDAL
     ''' </summary>
     Private Sub AjustaArquivosXML()
         Try
-            For Each FileName As String In My.Computer.FileSystem.GetFiles(SollaVia.Modelos.RalvatraInfo.diretorio_saida, FileIO.SearchOption.SearchTopLevelOnly, "*.xml")
+            For Each FileName As String In My.Computer.FileSystem.GetFiles(SollaVia.Modelos.RalvatraInfo.diretorio_saida, FileIO.SearchOption.SearchTopLevelOnly, "*.xml", "*.XML")
                 Dim blnCFe As Boolean = False
                 Dim blnCTe As Boolean = False
                 Dim blnNFe As Boolean = False
@@ -551,7 +551,7 @@ Public Class ImportaXMLDAL
             Dim strTipoDocumento As String = Left(strArquivo, 3)
             If strTipoDocumento = "NFS" Then strTipoDocumento = Left(strArquivo, 4)
 
-            Dim strArquivoDestino As String = SollaVia.Modelos.RalvatraInfo.diretorio_entrada + "\Armazenamento\" + strTipoDocumento + "\" + strArquivo
+            Dim strArquivoDestino As String = SollaVia.Modelos.RalvatraInfo.diretorio_entrada + Path.DirectorySeparatorChar + "Armazenamento" + Path.DirectorySeparatorChar + strTipoDocumento + Path.DirectorySeparatorChar + strArquivo
 
             ' A folder that has just been created cannot hold the file, so the delete is needed
             ' only when the folder already existed.
@@ -1235,7 +1235,7 @@ Public Class ImportaXMLDAL
     End Sub
 
     ''' <summary>
-    ''' Joins folder and name with a backslash. It throws when the name holds any character invalid
+    ''' Joins folder and name with the path separator. It throws when the name holds any character invalid
     ''' in a file name, path separators included, and the exception aborts the whole
     ''' AjustaArquivosXML run.
     ''' </summary>
@@ -1244,7 +1244,7 @@ Public Class ImportaXMLDAL
             Throw New Exception("Nome de arquivo inválido: " + pstrNome)
         End If
 
-        Return pstrPasta + "\" + pstrNome
+        Return pstrPasta + Path.DirectorySeparatorChar + pstrNome
     End Function
 
     ''' <summary>

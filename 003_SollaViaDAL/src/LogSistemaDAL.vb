@@ -64,13 +64,13 @@ Public Class LogSistemaDAL : Implements ILogSistema
         ' Files live under log_<tipo> in the current working directory, which is created on
         ' first use. The name is today's short date with "/" turned into "-", so dd/MM/yyyy
         ' gives dd-MM-yyyy_erro.xml. The exact name follows the machine's culture settings.
-        If Not Directory.Exists(Directory.GetCurrentDirectory & "\log_" & pstrTipo) Then Directory.CreateDirectory(Directory.GetCurrentDirectory & "\log_" & pstrTipo)
+        If Not Directory.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "log_" & pstrTipo) Then Directory.CreateDirectory(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "log_" & pstrTipo)
         Dim ds As New DataSet
         ' The dataset name becomes the root element of the written XML.
         ds.DataSetName = "log_" & pstrTipo
         'Carrega arquivo XML
-        If System.IO.File.Exists(Directory.GetCurrentDirectory & "\log_" & pstrTipo & "\" & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml") = True Then
-            ds.ReadXml(Directory.GetCurrentDirectory & "\log_" & pstrTipo & "\" & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml")
+        If System.IO.File.Exists(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml") = True Then
+            ds.ReadXml(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml")
         End If
         Return ds
     End Function
@@ -79,7 +79,7 @@ Public Class LogSistemaDAL : Implements ILogSistema
         Try
             ' FileMode.Create truncates any existing file, so the dataset must already hold
             ' the earlier rows of the day.
-            Dim cst As New FileStream(Directory.GetCurrentDirectory & "\log_" & pstrTipo & "\" & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml", FileMode.Create)
+            Dim cst As New FileStream(Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & Today.ToShortDateString.Replace("/", "-") & "_" & pstrTipo & ".xml", FileMode.Create)
             ' The log files are written as UTF-16.
             Dim xtw As New XmlTextWriter(cst, System.Text.Encoding.Unicode)
             pdslog.WriteXml(xtw)

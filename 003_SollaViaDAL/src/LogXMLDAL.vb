@@ -40,8 +40,8 @@ Public Class LogXMLDAL
                 GravaLogXMLConfiguracao(pstrDiretorioValidacao, dslog, pstrIdChaveNFe, pstrDiretorioSerieNota)
             Else
                 ' A valid document keeps no log, so any earlier log is removed.
-                If File.Exists(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-val.xml") Then
-                    File.Delete(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-val.xml")
+                If File.Exists(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-val.xml") Then
+                    File.Delete(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-val.xml")
                 End If
             End If
 
@@ -82,16 +82,16 @@ Public Class LogXMLDAL
     ''' </summary>
     Private Function RetornaLogXMLConfiguracao(ByVal pstrDiretorioValidacao As String, ByVal pstrIdChaveNFe As String, ByVal pstrDiretorioSerieNota As String) As DataSet
 
-        If (Not Directory.Exists(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota)) Then
-            Directory.CreateDirectory(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota)
+        If (Not Directory.Exists(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)) Then
+            Directory.CreateDirectory(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
         End If
         Dim dslog As New DataSet
         ' The data set name becomes the root element of the log. For example, series folder "1"
         ' gives <log_1>.
         dslog.DataSetName = "log_" & pstrDiretorioSerieNota
 
-        If File.Exists(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-val.xml") Then
-            File.Delete(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-val.xml")
+        If File.Exists(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-val.xml") Then
+            File.Delete(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-val.xml")
         End If
 
         Return dslog
@@ -103,7 +103,7 @@ Public Class LogXMLDAL
 
             ' FileMode.Create overwrites any existing log, and Encoding.Unicode writes it as
             ' UTF-16.
-            Dim fs As New FileStream(pstrDiretorioValidacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-val.xml", FileMode.Create)
+            Dim fs As New FileStream(pstrDiretorioValidacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-val.xml", FileMode.Create)
             Dim tw As New XmlTextWriter(fs, Encoding.Unicode)
 
             pdslog.WriteXml(tw)

@@ -548,7 +548,7 @@ Public Class RalvatraDAL : Implements ISollaVia
 
                     Dim strDiretorio As String = String.Empty
                     Dim strArquivo As String = String.Empty
-                    strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & "\" & nNfeInutilizacao.diretorioinutilizacao
+                    strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & nNfeInutilizacao.diretorioinutilizacao
                     strArquivo = nNfeInutilizacao.arquivo & ".xml"
 
                     ' Voiding files go to their own folder per id under
@@ -558,11 +558,11 @@ Public Class RalvatraDAL : Implements ISollaVia
                         IO.Directory.CreateDirectory(strDiretorio)
                     End If
 
-                    If IO.File.Exists(strDiretorio & "\" & strArquivo) Then
-                        IO.File.Delete(strDiretorio & "\" & strArquivo)
+                    If IO.File.Exists(strDiretorio & Path.DirectorySeparatorChar & strArquivo) Then
+                        IO.File.Delete(strDiretorio & Path.DirectorySeparatorChar & strArquivo)
                     End If
 
-                    Dim strNomeArquivoInutilizacao As String = strDiretorio & "\" & strArquivo
+                    Dim strNomeArquivoInutilizacao As String = strDiretorio & Path.DirectorySeparatorChar & strArquivo
                     ' UTF8Encoding() writes no byte-order mark, and Formatting.None adds no
                     ' indentation, so the file holds the XML exactly as loaded.
                     Dim objXmlTW As New System.Xml.XmlTextWriter(strNomeArquivoInutilizacao, New UTF8Encoding())
@@ -998,27 +998,27 @@ Public Class RalvatraDAL : Implements ISollaVia
             If pNFe.tipo = 0 Then '0-envio, 1-cancelamento, 2-inutilização,3-Carta Correção
                 ' Only type 0 goes to diretorio_envio. The other types go to
                 ' diretorio_xmlsemassinado.
-                strDiretorio = RalvatraInfo.diretorio_envio & "\" & pNFe.diretorioserienota
+                strDiretorio = RalvatraInfo.diretorio_envio & Path.DirectorySeparatorChar & pNFe.diretorioserienota
                 strArquivo = pNFe.chave_nfe & "-env-lot.xml"
             ElseIf pNFe.tipo = 1 Then
-                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & "\" & pNFe.diretorioserienota
+                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota
                 strArquivo = pNFe.chave_nfe & "-can.xml"
             ElseIf pNFe.tipo = 2 Then 'Não é necessário, pois a rotina de inutilização possui sua própria pasta
-                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & "\" & pNFe.diretorioserienota
+                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota
                 strArquivo = pNFe.chave_nfe & "-inu.xml"
             ElseIf pNFe.tipo = 3 Then 'Carta Correção
-                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & "\" & pNFe.diretorioserienota
+                strDiretorio = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota
                 strArquivo = pNFe.chave_nfe & "-car.xml"
             End If
 
             If Not IO.Directory.Exists(strDiretorio) Then
                 IO.Directory.CreateDirectory(strDiretorio)
             End If
-            If IO.File.Exists(strDiretorio & "\" & strArquivo) Then
-                IO.File.Delete(strDiretorio & "\" & strArquivo)
+            If IO.File.Exists(strDiretorio & Path.DirectorySeparatorChar & strArquivo) Then
+                IO.File.Delete(strDiretorio & Path.DirectorySeparatorChar & strArquivo)
             End If
 
-            Dim strNomeArquivoEnv As String = strDiretorio & "\" & strArquivo
+            Dim strNomeArquivoEnv As String = strDiretorio & Path.DirectorySeparatorChar & strArquivo
             Dim objXmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             objXmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(objXmlTW)
@@ -1029,8 +1029,8 @@ Public Class RalvatraDAL : Implements ISollaVia
             ' NullReferenceException aborts the batch.
             If pNFe.tipo = 0 Then
                 Dim dataset As New System.Data.DataSet
-                If IO.File.Exists(strDiretorio & "\" & strArquivo) = True Then
-                    dataset.ReadXml(strDiretorio & "\" & strArquivo)
+                If IO.File.Exists(strDiretorio & Path.DirectorySeparatorChar & strArquivo) = True Then
+                    dataset.ReadXml(strDiretorio & Path.DirectorySeparatorChar & strArquivo)
                 End If
                 If dataset.Tables("infNFe").Columns.Item("versao") Is Nothing = False Then
                     pNFe.versao = dataset.Tables("infNFe").Rows(0).Item("versao").ToString
@@ -1084,22 +1084,22 @@ Public Class RalvatraDAL : Implements ISollaVia
 
                 'Pode clonar esse xml assinado para compor a pasta nfecancelamento se o mesmo existir
 
-                If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota) Then
-                    IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota)
+                If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota) Then
+                    IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota)
                 End If
-                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml") = True Then
-                    IO.File.Delete(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml")
+                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml") = True Then
+                    IO.File.Delete(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml")
                 End If
 
-                Dim strNomeArquivoValidado As String = RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml"
+                Dim strNomeArquivoValidado As String = RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml"
                 Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoValidado, New UTF8Encoding())
                 xmlTW.Formatting = System.Xml.Formatting.None
                 doc1.Save(xmlTW)
                 xmlTW.Close()
 
                 Dim dataset As New System.Data.DataSet
-                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml") = True Then
-                    dataset.ReadXml(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml")
+                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml") = True Then
+                    dataset.ReadXml(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml")
                 End If
 
                 If dataset.Tables("infNFe").Columns.Item("versao") Is Nothing = False Then
@@ -1142,22 +1142,22 @@ Public Class RalvatraDAL : Implements ISollaVia
                 Dim doc1 As New System.Xml.XmlDocument
                 doc1.LoadXml(strSQL.ToString)
 
-                If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota) Then
-                    IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota)
+                If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota) Then
+                    IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota)
                 End If
-                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml") = True Then
-                    IO.File.Delete(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml")
+                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml") = True Then
+                    IO.File.Delete(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml")
                 End If
 
-                Dim strNomeArquivoValidado As String = RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml"
+                Dim strNomeArquivoValidado As String = RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml"
                 Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoValidado, New UTF8Encoding())
                 xmlTW.Formatting = System.Xml.Formatting.None
                 doc1.Save(xmlTW)
                 xmlTW.Close()
 
                 Dim dataset As New System.Data.DataSet
-                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml") = True Then
-                    dataset.ReadXml(RalvatraInfo.diretorio_xmlassinado & "\" & pNFe.diretorioserienota & "\" & pNFe.chave_nfe & "-nfe.xml")
+                If IO.File.Exists(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml") = True Then
+                    dataset.ReadXml(RalvatraInfo.diretorio_xmlassinado & Path.DirectorySeparatorChar & pNFe.diretorioserienota & Path.DirectorySeparatorChar & pNFe.chave_nfe & "-nfe.xml")
                 End If
 
                 If dataset.Tables("infNFe").Columns.Item("versao") Is Nothing = False Then
@@ -1191,7 +1191,7 @@ Public Class RalvatraDAL : Implements ISollaVia
 
             ' The schema file must exist under pstrDiretorioSchemas, because its table names
             ' (distDFeInt, distNSU) are used directly below.
-            XMLDataset.ReadXmlSchema(pstrDiretorioSchemas & "\distDFeInt_v1.01.xsd")
+            XMLDataset.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "distDFeInt_v1.01.xsd")
             ' Constraints are switched off because rows are added with only some schema
             ' columns filled and the link keys set by hand.
             XMLDataset.EnforceConstraints = False
@@ -1235,15 +1235,15 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim doc1 As New System.Xml.XmlDocument
             doc1.LoadXml(StrWriterXML.ToString)
 
-            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pNfeConsultaDest.diretoriomanifestacao) Then
-                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & "\" & pNfeConsultaDest.diretoriomanifestacao)
+            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNfeConsultaDest.diretoriomanifestacao) Then
+                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNfeConsultaDest.diretoriomanifestacao)
             End If
             ' Any earlier file with the same name is replaced.
-            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pNfeConsultaDest.diretoriomanifestacao & "\" & strTexto & ".xml") = True Then
-                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & "\" & pNfeConsultaDest.diretoriomanifestacao & "\" & strTexto & ".xml")
+            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNfeConsultaDest.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml") = True Then
+                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNfeConsultaDest.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml")
             End If
 
-            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & "\" & pNfeConsultaDest.diretoriomanifestacao & "\" & strTexto & ".xml"
+            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pNfeConsultaDest.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml"
             Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             xmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(xmlTW)
@@ -1258,7 +1258,7 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim strTexto As String = String.Empty
             Dim XMLDataset As New System.Data.DataSet
 
-            XMLDataset.ReadXmlSchema(pstrDiretorioSchemas & "\envConfRecebto_v1.00.xsd")
+            XMLDataset.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "envConfRecebto_v1.00.xsd")
             XMLDataset.EnforceConstraints = False
 
             strTexto = pRecepcaoEvento.arquivo
@@ -1333,15 +1333,15 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim doc1 As New System.Xml.XmlDocument
             doc1.LoadXml(StrWriterXML.ToString)
 
-            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pRecepcaoEvento.diretoriomanifestacao) Then
-                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & "\" & pRecepcaoEvento.diretoriomanifestacao)
+            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pRecepcaoEvento.diretoriomanifestacao) Then
+                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pRecepcaoEvento.diretoriomanifestacao)
             End If
 
-            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pRecepcaoEvento.diretoriomanifestacao & "\" & strTexto & ".xml") = True Then
-                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & "\" & pRecepcaoEvento.diretoriomanifestacao & "\" & strTexto & ".xml")
+            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pRecepcaoEvento.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml") = True Then
+                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pRecepcaoEvento.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml")
             End If
 
-            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & "\" & pRecepcaoEvento.diretoriomanifestacao & "\" & strTexto & ".xml"
+            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pRecepcaoEvento.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml"
             Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             xmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(xmlTW)
@@ -1358,7 +1358,7 @@ Public Class RalvatraDAL : Implements ISollaVia
 
             ' Same schema and root as the consultation request, but with consChNFe for one key
             ' instead of distNSU.
-            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & "\distDFeInt_v1.01.xsd")
+            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "distDFeInt_v1.01.xsd")
             xmlDataset.EnforceConstraints = False
 
             strTexto = pDownloadNF.arquivo
@@ -1390,14 +1390,14 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim doc1 As New System.Xml.XmlDocument
             doc1.LoadXml(StrWriterXML.ToString)
 
-            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDownloadNF.diretoriomanifestacao) Then
-                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDownloadNF.diretoriomanifestacao)
+            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDownloadNF.diretoriomanifestacao) Then
+                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDownloadNF.diretoriomanifestacao)
             End If
-            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDownloadNF.diretoriomanifestacao & "\" & strTexto & ".xml") = True Then
-                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDownloadNF.diretoriomanifestacao & "\" & strTexto & ".xml")
+            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDownloadNF.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml") = True Then
+                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDownloadNF.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml")
             End If
 
-            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & "\" & pDownloadNF.diretoriomanifestacao & "\" & strTexto & ".xml"
+            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDownloadNF.diretoriomanifestacao & Path.DirectorySeparatorChar & strTexto & ".xml"
             Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             xmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(xmlTW)
@@ -1414,7 +1414,7 @@ Public Class RalvatraDAL : Implements ISollaVia
 
             ' The CTe distribution schema is version 1.00, unlike the 1.01 NFe schema used
             ' above.
-            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & "\distDFeInt_v1.00.xsd")
+            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "distDFeInt_v1.00.xsd")
             xmlDataset.EnforceConstraints = False
 
             xmlDataset.DataSetName = "comprovanteentregacte"
@@ -1448,14 +1448,14 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim doc1 As New System.Xml.XmlDocument
             doc1.LoadXml(StrWriterXML.ToString)
 
-            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pComprovante.DiretorioComprovante) Then
-                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & "\" & pComprovante.DiretorioComprovante)
+            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pComprovante.DiretorioComprovante) Then
+                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pComprovante.DiretorioComprovante)
             End If
-            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pComprovante.DiretorioComprovante & "\" & pComprovante.Arquivo & ".xml") = True Then
-                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & "\" & pComprovante.DiretorioComprovante & "\" & pComprovante.Arquivo & ".xml")
+            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pComprovante.DiretorioComprovante & Path.DirectorySeparatorChar & pComprovante.Arquivo & ".xml") = True Then
+                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pComprovante.DiretorioComprovante & Path.DirectorySeparatorChar & pComprovante.Arquivo & ".xml")
             End If
 
-            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & "\" & pComprovante.DiretorioComprovante & "\" & pComprovante.Arquivo & ".xml"
+            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pComprovante.DiretorioComprovante & Path.DirectorySeparatorChar & pComprovante.Arquivo & ".xml"
             Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             xmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(xmlTW)
@@ -1472,7 +1472,7 @@ Public Class RalvatraDAL : Implements ISollaVia
 
             ' The event envelope and its body come from two schemas, so two DataSets are built
             ' and their texts are joined afterwards.
-            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & "\eventoCTe_v3.00.xsd")
+            xmlDataset.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "eventoCTe_v3.00.xsd")
             xmlDataset.EnforceConstraints = False
 
             xmlDataset.DataSetName = "desacordocte"
@@ -1515,7 +1515,7 @@ Public Class RalvatraDAL : Implements ISollaVia
             ' The evPrestDesacordo body comes from a separate schema and DataSet. It is
             ' serialized on its own and then spliced inside detEvento by AjustaCTeXML.
             Dim xmlDataset1 As New System.Data.DataSet
-            xmlDataset1.ReadXmlSchema(pstrDiretorioSchemas & "\evPrestDesacordo_v3.00.xsd")
+            xmlDataset1.ReadXmlSchema(pstrDiretorioSchemas & Path.DirectorySeparatorChar & "evPrestDesacordo_v3.00.xsd")
             xmlDataset1.EnforceConstraints = False
 
             nRow = xmlDataset1.Tables("evPrestDesacordo").NewRow()
@@ -1535,14 +1535,14 @@ Public Class RalvatraDAL : Implements ISollaVia
             Dim doc1 As New System.Xml.XmlDocument
             doc1.LoadXml(StrWriterXmlRecepcao.ToString)
 
-            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDesacordo.DiretorioDesacordo) Then
-                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDesacordo.DiretorioDesacordo)
+            If Not IO.Directory.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDesacordo.DiretorioDesacordo) Then
+                IO.Directory.CreateDirectory(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDesacordo.DiretorioDesacordo)
             End If
-            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDesacordo.DiretorioDesacordo & "\" & pDesacordo.Arquivo & ".xml") = True Then
-                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & "\" & pDesacordo.DiretorioDesacordo & "\" & pDesacordo.Arquivo & ".xml")
+            If IO.File.Exists(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDesacordo.DiretorioDesacordo & Path.DirectorySeparatorChar & pDesacordo.Arquivo & ".xml") = True Then
+                IO.File.Delete(RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDesacordo.DiretorioDesacordo & Path.DirectorySeparatorChar & pDesacordo.Arquivo & ".xml")
             End If
 
-            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & "\" & pDesacordo.DiretorioDesacordo & "\" & pDesacordo.Arquivo & ".xml"
+            Dim strNomeArquivoEnv As String = RalvatraInfo.diretorio_xmlsemassinado & Path.DirectorySeparatorChar & pDesacordo.DiretorioDesacordo & Path.DirectorySeparatorChar & pDesacordo.Arquivo & ".xml"
             Dim xmlTW As New System.Xml.XmlTextWriter(strNomeArquivoEnv, New UTF8Encoding())
             xmlTW.Formatting = System.Xml.Formatting.None
             doc1.Save(xmlTW)

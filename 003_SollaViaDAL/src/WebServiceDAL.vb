@@ -62,8 +62,8 @@ Public Class WebServiceDAL : Implements IWebService
                     Dim dst1 As New DataSet
                     ' Without the send file, nothing is inserted or sent and the service
                     ' status is returned.
-                    If Not System.IO.File.Exists(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot.xml") Then Return objStatusServico.cStat
-                    dst1.ReadXml(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot.xml")
+                    If Not System.IO.File.Exists(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot.xml") Then Return objStatusServico.cStat
+                    dst1.ReadXml(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot.xml")
                     Dim strCnpj As String = String.Empty
                     If (dst1.Tables("dest") IsNot Nothing) Then
                         If (dst1.Tables("dest").Columns("CNPJ") IsNot Nothing) Then
@@ -325,8 +325,8 @@ Public Class WebServiceDAL : Implements IWebService
             If pstrStatusServico = "107" Then
                 ' Without the send return file, an empty status is returned and no row is
                 ' touched.
-                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot-ret.xml") Then Return strRetorno
-                dst1.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot-ret.xml")
+                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot-ret.xml") Then Return strRetorno
+                dst1.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot-ret.xml")
                 strRetorno = dst1.Tables.Item("retEnviNFe").Rows(0).Item("cStat").ToString
             Else
                 strRetorno = pstrStatusServico
@@ -340,8 +340,8 @@ Public Class WebServiceDAL : Implements IWebService
             ' 0 and no analysed status is written.
             If (pintIdXmlReceita = 0) Then
                 Dim dst2 As New DataSet
-                If Not System.IO.File.Exists(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot.xml") Then Return strRetorno
-                dst2.ReadXml(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot.xml")
+                If Not System.IO.File.Exists(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot.xml") Then Return strRetorno
+                dst2.ReadXml(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot.xml")
 
 
                 Dim strCnpj As String = String.Empty
@@ -459,8 +459,8 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim strRetorno As String = String.Empty
             Dim dst1 As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Return strRetorno
-            dst1.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Return strRetorno
+            dst1.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml")
             strRetorno = dst1.Tables("retConsReciNFe").Rows(0).Item("cStat").ToString
             Dim strUpdate As String = String.Empty
             Dim strSQLAtualizar As String
@@ -535,8 +535,8 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim strRetorno As String = String.Empty
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml") Then Return strRetorno
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml") Then Return strRetorno
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml")
             strRetorno = dst.Tables("infEvento").Rows(0).Item("cStat").ToString
             Dim strUpdate As String = String.Empty
             If (strRetorno = "135" Or strRetorno = "155") Then
@@ -572,9 +572,9 @@ Public Class WebServiceDAL : Implements IWebService
                 ' event, and the organ code is used as the UF.
                 strRetorno = ConsultaSituacaoNFe(pinfoCertificado, pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrWebService, dst.Tables("infEvento").Rows(0).Item("tpAmb").ToString, dst.Tables("infEvento").Rows(0).Item("cOrgao"))
                 If (strRetorno = "135" Or strRetorno = "155") Then
-                    If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-con-sit-nfe.xml") Then Return strRetorno
+                    If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml") Then Return strRetorno
                     Dim dst1 As New DataSet
-                    dst1.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-con-sit-nfe.xml")
+                    dst1.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml")
                     Dim intRetEvento As Integer = dst1.Tables("retEvento").Rows(0).Item("retEvento_Id").ToString
                     ' ReadXml adds a retEvento_Id column to link nested rows to their parent.
                     ' This keeps only the events under the first retEvento.
@@ -590,7 +590,7 @@ Public Class WebServiceDAL : Implements IWebService
                         pstrnRec = dr(intCount).Item(17).ToString
                         If Not String.IsNullOrEmpty(pstrnRec) Then Exit For
                     Next
-                    Dim procCancelamentoprot As New XmlDocument : procCancelamentoprot.Load(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-con-sit-nfe.xml")
+                    Dim procCancelamentoprot As New XmlDocument : procCancelamentoprot.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml")
                     ' The recovered event is taken by position: child 9 of the consultation
                     ' root, then its child 1. A different element order in the consultation
                     ' reply picks the wrong node.
@@ -602,12 +602,12 @@ Public Class WebServiceDAL : Implements IWebService
                     Dim strNomeArquivo As String = pstrIdChaveNFe + "_v1.00-procCancNFe.xml"
                     Dim strArquivoDiretorio As String = String.Empty
                     If pdiretorio.criapasta_entrada = 1 Then
-                        If Not System.IO.Directory.Exists(pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota) Then
-                            System.IO.Directory.CreateDirectory(pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota)
+                        If Not System.IO.Directory.Exists(pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                            System.IO.Directory.CreateDirectory(pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
                         End If
-                        strArquivoDiretorio = pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota + "\" + strNomeArquivo
+                        strArquivoDiretorio = pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strNomeArquivo
                     Else
-                        strArquivoDiretorio = pdiretorio.diretorio_entrada + "\" + strNomeArquivo
+                        strArquivoDiretorio = pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + strNomeArquivo
                     End If
                     Dim objXmlTextWriterGerado As New XmlTextWriter(strArquivoDiretorio, New System.Text.UTF8Encoding)
                     objXmlTextWriterGerado.Formatting = Formatting.None
@@ -654,8 +654,8 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim strRetorno As String = String.Empty
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrIdChaveNFe + "-ret.xml") Then Return strRetorno
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrIdChaveNFe + "-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-ret.xml") Then Return strRetorno
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-ret.xml")
             strRetorno = dst.Tables("infInut").Rows(0).Item("cStat").ToString
             Dim strUpdate As String = String.Empty
             If (strRetorno = "102") Then
@@ -704,8 +704,8 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim strRetorno As String = String.Empty
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml") Then Return strRetorno
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml") Then Return strRetorno
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml")
             strRetorno = dst.Tables("infEvento").Rows(0).Item("cStat").ToString
             Dim strUpdate As String = String.Empty
             If (strRetorno = "135") Then
@@ -757,8 +757,8 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim strRetorno As String = String.Empty
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml") Then Return strRetorno
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return strRetorno
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             strRetorno = dst.Tables("retDistDFeInt").Rows(0).Item("cStat").ToString
             Dim strUpdate As String = String.Empty
             ' 137 and 138 store the last NSU and the return. statussolicitacao 1 marks success
@@ -791,8 +791,8 @@ Public Class WebServiceDAL : Implements IWebService
             ' loop, for the summaries.
             If (strRetorno = "138") Then
                 Dim dstpedido As New DataSet
-                If System.IO.File.Exists(pdiretorio.diretorio_envio + "\" + pstrDiretorio + "\" + pstrArquivo + "-ped.xml") Then
-                    dstpedido.ReadXml(pdiretorio.diretorio_envio + "\" + pstrDiretorio + "\" + pstrArquivo + "-ped.xml")
+                If System.IO.File.Exists(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml") Then
+                    dstpedido.ReadXml(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml")
                 End If
                 ' Every docZip entry is written to the same -resu.xml file, which the next
                 ' entry overwrites. Each entry must therefore be fully handled within its own
@@ -805,7 +805,7 @@ Public Class WebServiceDAL : Implements IWebService
                     Using objGzipStream As New MemoryStream(byteDocu)
                         Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
                             Using sr As New StreamReader(objGeraXML)
-                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-resu.xml"
+                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-resu.xml"
                                 If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
                                 Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
                                 Dim xmlDocGerado As New XmlDocument
@@ -840,7 +840,7 @@ Public Class WebServiceDAL : Implements IWebService
                     Dim blnInsereEvento As Boolean = False
 
                     Dim dstXmlDownload As New DataSet : dstXmlDownload.ReadXml(strDocumentoGeracao)
-                    Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_envio + "\" + pstrDiretorio + "\" + pstrArquivo + "-ped.xml")
+                    Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml")
                     Dim xmlDocRetorno As New XmlDocument : xmlDocRetorno.Load(strDocumentoGeracao)
                     ' Only the first six or seven characters of the schema name are compared,
                     ' so any suffix is ignored. A schema value shorter than that throws.
@@ -971,8 +971,8 @@ Public Class WebServiceDAL : Implements IWebService
             ' An already manifested note sends nothing and has no return file, so it is
             ' treated as 135.
             If Not pblnJaManifestada Then
-                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml") Then Return strRetorno
-                dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return strRetorno
+                dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
                 If dst.Tables("infEvento") Is Nothing Then
                     If (dst.Tables("infEvento") Is Nothing) Then
                         strRetorno = dst.Tables("retConsNFeDest").Rows(0).Item("cStat").ToString
@@ -991,7 +991,7 @@ Public Class WebServiceDAL : Implements IWebService
             Else
                 If (strRetorno = "135" Or strRetorno = "136") Then
                     Dim xmlDocProtocolo As New XmlDocument : xmlDocProtocolo = XMLProcNFe(5, pdiretorio, pstrDiretorio, pstrArquivo, String.Empty, dst.Tables("retEvento").Rows(0).Item("versao").ToString)
-                    Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+                    Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
                     strUpdate = "protocolo = '" + String.Empty + "', " +
                         "statusenvio = '" + MySqlHelper.EscapeString(dst.Tables("retEnvEvento").Rows(0).Item("cStat").ToString) + "', " +
                         "descricaostatusenvio = '" + MySqlHelper.EscapeString(dst.Tables("retEnvEvento").Rows(0).Item("xMotivo").ToString) + "', " +
@@ -1100,9 +1100,9 @@ Public Class WebServiceDAL : Implements IWebService
                     End While
                 End Using
                 If Not String.IsNullOrEmpty(strxmldocdowload) Then
-                    Dim strArquivoDiretorio As String = pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio
+                    Dim strArquivoDiretorio As String = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio
                     If Not System.IO.Directory.Exists(strArquivoDiretorio) Then System.IO.Directory.CreateDirectory(strArquivoDiretorio)
-                    strArquivoDiretorio = strArquivoDiretorio + "\" + pstrArquivo + "-download.xml"
+                    strArquivoDiretorio = strArquivoDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-download.xml"
                     If System.IO.File.Exists(strArquivoDiretorio) Then System.IO.File.Delete(strArquivoDiretorio)
                     Dim objXmlTextWriterGerado As New XmlTextWriter(strArquivoDiretorio, New System.Text.UTF8Encoding)
                     Dim xmlDocNFe As New XmlDocument
@@ -1114,8 +1114,8 @@ Public Class WebServiceDAL : Implements IWebService
             Else
                 Dim dst As New DataSet
                 ' Without a return file, nothing is updated and an empty status is returned.
-                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml") Then Return strStatusRet
-                dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+                If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return strStatusRet
+                dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
                 strStatusRet = dst.Tables("retDistDFeInt").Rows(0).Item("cStat").ToString
                 Dim strUpdate As String = String.Empty
                 If (strStatusRet = "138") Then
@@ -1125,7 +1125,7 @@ Public Class WebServiceDAL : Implements IWebService
                         Using objGzipStream As New MemoryStream(byteDocu)
                             Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
                                 Using sr As New StreamReader(objGeraXML)
-                                    strDocumentoGeracao = pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-download.xml"
+                                    strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-download.xml"
                                     If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
                                     Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
                                     Dim xmlDocGerado As New XmlDocument
@@ -1171,16 +1171,16 @@ Public Class WebServiceDAL : Implements IWebService
     Private Function RetornaComprovanteEntregaCTe(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pintIdComprovanteEntrega As Integer) As String
         Try
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml") Then Return String.Empty
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return String.Empty
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             Dim strUpdateEnvio As String = String.Empty
             ' Request and response XML are stored only for 135 and 136. Every result still
             ' updates status, reason and statussolicitacao.
             If (Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "135" Or Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "136") Then
                 Dim xmlDocPedido As New XmlDocument
-                xmlDocPedido.Load(pdiretorio.diretorio_envio + "\" + pstrDiretorio + "\" + pstrArquivo + "-ped.xml")
+                xmlDocPedido.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml")
                 Dim xmlDocRetorno As New XmlDocument
-                xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+                xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
                 strUpdateEnvio = ", datahoraenvio = '" + MySqlHelper.EscapeString(Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("dhResp")).Replace("T", " ").Replace("-03:00", "")) + "', " +
                         "xmlenvio = '" + MySqlHelper.EscapeString(xmlDocPedido.OuterXml) + "', " +
                         "xmlretorno = '" + MySqlHelper.EscapeString(xmlDocRetorno.OuterXml) + "' "
@@ -1203,7 +1203,7 @@ Public Class WebServiceDAL : Implements IWebService
                     Using objGzipStream As New MemoryStream(byteDocu)
                         Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
                             Using sr As New StreamReader(objGeraXML)
-                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-comprovante" + x.ToString + ".xml"
+                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-comprovante" + x.ToString + ".xml"
                                 If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
                                 Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
                                 Dim xmlDocGerado As New XmlDocument
@@ -1225,12 +1225,12 @@ Public Class WebServiceDAL : Implements IWebService
     Private Function RetornaDesacordoCTe(pdiretorio As ConfigDiretorioInfo, pstrDiretorio As String, pstrArquivo As String, pintIdDesacordo As Integer) As String
         Try
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml") Then Return String.Empty
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return String.Empty
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             Dim xmlDocPedido As New XmlDocument
-            xmlDocPedido.Load(pdiretorio.diretorio_envio + "\" + pstrDiretorio + "\" + pstrArquivo + "-ped.xml")
+            xmlDocPedido.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml")
             Dim xmlDocRetorno As New XmlDocument
-            xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+            xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             Dim strSQLAtualizar As String = String.Empty
             strSQLAtualizar = "update ctedesacordo set xmlenvio = '" + MySqlHelper.EscapeString(xmlDocPedido.OuterXml) + "', xmlretorno = '" + MySqlHelper.EscapeString(xmlDocRetorno.OuterXml) + "', statusretorno = @cStat, " +
                         "descricaostatusretorno = '" + MySqlHelper.EscapeString(Convert.ToString(dst.Tables("infEvento").Rows(0).Item("xMotivo"))) + "', " +
@@ -1247,7 +1247,7 @@ Public Class WebServiceDAL : Implements IWebService
                     Using objGzipStream As New MemoryStream(byteDocu)
                         Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
                             Using sr As New StreamReader(objGeraXML)
-                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-comprovante" + x.ToString + ".xml"
+                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-comprovante" + x.ToString + ".xml"
                                 If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
                                 Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
                                 Dim xmlDocGerado As New XmlDocument
@@ -1305,8 +1305,8 @@ Public Class WebServiceDAL : Implements IWebService
 
             End If
 
-            Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + strPedido)
-            Dim xmlDocRetorno As New XmlDocument : xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + strRetorno)
+            Dim xmlDocPedido As New XmlDocument : xmlDocPedido.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strPedido)
+            Dim xmlDocRetorno As New XmlDocument : xmlDocRetorno.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strRetorno)
             Dim strXmlAutorizado As String = String.Empty
             If (pintTipoNFe = 0) Then
                 strXmlAutorizado = "<?xml version=""1.0"" encoding=""UTF-8""?>" +
@@ -1338,12 +1338,12 @@ Public Class WebServiceDAL : Implements IWebService
             ' With criapasta_entrada = 1 each series gets its own subfolder, created on first
             ' use. Otherwise every file goes straight into diretorio_entrada.
             If pdiretorio.criapasta_entrada = 1 Then
-                If Not System.IO.Directory.Exists(pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota) Then
-                    System.IO.Directory.CreateDirectory(pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota)
+                If Not System.IO.Directory.Exists(pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                    System.IO.Directory.CreateDirectory(pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
                 End If
-                strArquivoDiretorio = pdiretorio.diretorio_entrada + "\" + pstrDiretorioSerieNota + "\" + strDocumentoGeracao
+                strArquivoDiretorio = pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strDocumentoGeracao
             Else
-                strArquivoDiretorio = pdiretorio.diretorio_entrada + "\" + strDocumentoGeracao
+                strArquivoDiretorio = pdiretorio.diretorio_entrada + Path.DirectorySeparatorChar + strDocumentoGeracao
             End If
             Dim objXmlTextWriterGerado As New XmlTextWriter(strArquivoDiretorio, New System.Text.UTF8Encoding)
             objXmlTextWriterGerado.Formatting = Formatting.None
@@ -1387,16 +1387,16 @@ Public Class WebServiceDAL : Implements IWebService
             ' Only the top folder of the series is searched. If no signed file matches,
             ' nothing is copied and the load below reads whatever file is already in the send
             ' folder, or throws if there is none.
-            Dim colFileOrigem As String() = System.IO.Directory.GetFiles(pdiretorio.diretorio_xmlassinado + "\" + pstrDiretorioSerieNota, strPedidoRetorno, SearchOption.TopDirectoryOnly)
-            If Not System.IO.Directory.Exists(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota)
+            Dim colFileOrigem As String() = System.IO.Directory.GetFiles(pdiretorio.diretorio_xmlassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota, strPedidoRetorno, SearchOption.TopDirectoryOnly)
+            If Not System.IO.Directory.Exists(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
             For Each strFileGeracao In colFileOrigem
                 ' An existing send file is overwritten, so a re-sent note always goes out from
                 ' the current signed XML.
-                System.IO.File.Copy(strFileGeracao, pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + strPedidoEnvio, True)
+                System.IO.File.Copy(strFileGeracao, pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strPedidoEnvio, True)
             Next
-            pxmlDocNFe.Load(pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + strPedidoEnvio)
+            pxmlDocNFe.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + strPedidoEnvio)
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -1405,8 +1405,8 @@ Public Class WebServiceDAL : Implements IWebService
     Private Sub RetornaReciboXmlDocNFe(ByRef strtpAmb As String, ByRef strnRec As String, pdiretorio As ConfigDiretorioInfo, pstrDiretorioSerieNota As String, pstrIdChaveNFe As String)
         Try
             Dim dst As New DataSet
-            If System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot-ret.xml") Then
-                dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot-ret.xml")
+            If System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot-ret.xml") Then
+                dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot-ret.xml")
                 strtpAmb = dst.Tables("retEnviNFe").Rows(0).Item("tpAmb").ToString
                 strnRec = dst.Tables("infRec").Rows(0).Item("nRec").ToString
             End If
@@ -1716,7 +1716,7 @@ Public Class WebServiceDAL : Implements IWebService
         Try
             Dim blnRet As Boolean = False
             Dim dst As New DataSet
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorio + "\" + pstrArquivo + "-ret.xml")
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             If dst.Tables("docZip") IsNot Nothing Then
                 ' True only when the first document is not a summary, meaning the full note is
                 ' available. A reply without docZip gives false. A missing return file makes
@@ -1809,8 +1809,8 @@ Public Class WebServiceDAL : Implements IWebService
 
             Dim dst As New DataSet
             ' Without the poll return file, nothing is suspended.
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Exit Sub
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Exit Sub
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml")
             'Setar as informações dos duplicados para serem suspensos
             Dim strCStat As String = dst.Tables("infProt").Rows(0).Item("cStat").ToString
             Dim strRec As String = dst.Tables("retConsReciNFe").Rows(0).Item("nRec").ToString
@@ -1842,24 +1842,24 @@ Public Class WebServiceDAL : Implements IWebService
         Try
 
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Exit Sub
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-pro-rec-ret.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml") Then Exit Sub
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-pro-rec-ret.xml")
             'Setar as informações dos duplicados para serem suspensos
             Dim strCStat As String = dst.Tables("infProt").Rows(0).Item("cStat").ToString
             Dim strRec As String = dst.Tables("retConsReciNFe").Rows(0).Item("nRec").ToString
             Dim strIdChaveNFe As String = dst.Tables("infProt").Rows(0).Item("chNFe").ToString
             'Setar Chave Aprovada
             'Gerando xml com a nota aprovada
-            System.IO.File.Copy(pdiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-nfe.xml", pdiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota + "\NFe" + pstrIdChaveNFeAprovado + "-nfe.xml", True)
+            System.IO.File.Copy(pdiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-nfe.xml", pdiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + "NFe" + pstrIdChaveNFeAprovado + "-nfe.xml", True)
             Dim xmlDocNFe As New XmlDocument
-            xmlDocNFe.Load(pdiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota + "\NFe" + pstrIdChaveNFeAprovado + "-nfe.xml")
+            xmlDocNFe.Load(pdiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + "NFe" + pstrIdChaveNFeAprovado + "-nfe.xml")
             ' The old key is replaced as plain text across the whole document, so every
             ' occurrence changes, including the Id attribute. pstrIdChaveNFeAprovado is
             ' expected without the "NFe" prefix, because the file names add it.
             Dim strNFeAss As String = xmlDocNFe.OuterXml.Replace(strIdChaveNFe, pstrIdChaveNFeAprovado)
             Dim xmlDocNFeAss As New XmlDocument
             xmlDocNFeAss.LoadXml(strNFeAss)
-            Dim objXmlTextWriterGerado As New XmlTextWriter(pdiretorio.diretorio_xmlsemassinado + "\" + pstrDiretorioSerieNota + "\" + "NFe" + pstrIdChaveNFeAprovado + "-nfe.xml", New System.Text.UTF8Encoding)
+            Dim objXmlTextWriterGerado As New XmlTextWriter(pdiretorio.diretorio_xmlsemassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + "NFe" + pstrIdChaveNFeAprovado + "-nfe.xml", New System.Text.UTF8Encoding)
             objXmlTextWriterGerado.Formatting = Formatting.None
             xmlDocNFeAss.Save(objXmlTextWriterGerado)
             objXmlTextWriterGerado.Close()
@@ -1870,9 +1870,9 @@ Public Class WebServiceDAL : Implements IWebService
             ' files of the new key. The copies below expect the signed output to exist.
             objConfigCertificadoDAL.Assinatura(0, pstrIdChaveNFe, pdiretorio, pstrDiretorioSerieNota)
             'Copiar o xml asssinado para a pasta de envio, para que ficar inteligível caso o cliente não use envio de pasta
-            System.IO.File.Copy(pdiretorio.diretorio_xmlassinado + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-nfe.xml", pdiretorio.diretorio_envio + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot.xml", True)
+            System.IO.File.Copy(pdiretorio.diretorio_xmlassinado + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-nfe.xml", pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot.xml", True)
             'Copiar o xml do resultado da validação
-            System.IO.File.Copy(pdiretorio.diretorio_validacao + "\" + pstrDiretorioSerieNota + "\NFe" + strIdChaveNFe + "-env-lot-ret.xml", pdiretorio.diretorio_validacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-env-lot-ret.xml", True)
+            System.IO.File.Copy(pdiretorio.diretorio_validacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + "NFe" + strIdChaveNFe + "-env-lot-ret.xml", pdiretorio.diretorio_validacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-env-lot-ret.xml", True)
             Dim strSqlUpdate As String = String.Empty
             Dim strUpdate As String = "nfe_retorno_status = @cStat, " +
                 "envio_fim = now(), " +
@@ -1936,8 +1936,8 @@ Public Class WebServiceDAL : Implements IWebService
             Dim strVersaoConsultaProtocolo As String = "4.00"
             blnRetorno = objConsultaProtocoloWS.ConsultaProtocolo(pinfoCertificado, pdiretorio, pstrDiretorioSerieNota, pstrIdChaveNFe, pstrWebService, pstrtpAmb, pintUF, strVersaoConsultaProtocolo, NFeConsulta(strVersaoConsultaProtocolo, pstrtpAmb, pstrIdChaveNFe.Replace("NFe", String.Empty)))
             Dim dst As New DataSet
-            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-con-sit-nfe.xml") Then Throw New Exception("Falha no retorno da Consulta da situação da NFe")
-            dst.ReadXml(pdiretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-con-sit-nfe.xml")
+            If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml") Then Throw New Exception("Falha no retorno da Consulta da situação da NFe")
+            dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml")
             ' Only events nested under the first retEvento are considered, through the
             ' relation column ReadXml creates.
             Dim intRetEvento As Integer = dst.Tables("retEvento").Rows(0).Item("retEvento_Id").ToString

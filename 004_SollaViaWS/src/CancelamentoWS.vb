@@ -84,13 +84,13 @@ Public Class CancelamentoWS
 
             ' XmlTextWriter does not create missing folders and would throw if the series folder
             ' were absent.
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
             ' For example, "C:\NFe" and series folder "001" give "C:\NFe\001\<key>-can-ret.xml". A
             ' second event for the same key overwrites the earlier reply.
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             ' No indentation is added, so the file holds the reply as returned.
@@ -118,11 +118,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
                 _XmlRetorno.LoadXml(cancelamentoNFCE_sp.nfeRecepcaoEventoNF(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -148,11 +148,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
                 _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeAutorizacaoLote(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -178,11 +178,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
                 _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeAutorizacaoLote(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -209,11 +209,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
                 _XmlRetorno.LoadXml(cancelamentoNFE_sp.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -239,11 +239,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
             _XmlRetorno.LoadXml(cancelamentoNFCE_sp.nfeRecepcaoEventoNF(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -268,11 +268,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
             _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeAutorizacaoLote(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None
@@ -297,11 +297,11 @@ Public Class CancelamentoWS
             Dim _XmlRetorno As New XmlDocument
             _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeAutorizacaoLote(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-can-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
             Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRcancelamento.Formatting = Formatting.None

@@ -63,13 +63,13 @@ Public Class CartaCorrecaoWS
                 _XmlRetorno.LoadXml(_CartaCorrecao_sp.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
             ' XmlTextWriter would throw if the series folder were missing.
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
             ' For example, "C:\NFe" and series folder "001" give "C:\NFe\001\<key>-car-ret.xml". A
             ' later correction for the same key overwrites this file.
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
             Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRCartaCorrecao.Formatting = Formatting.None
@@ -95,11 +95,11 @@ Public Class CartaCorrecaoWS
             Dim _XmlRetorno As New XmlDocument
             _XmlRetorno.LoadXml(_CartaCorrecao_sp.nfeRecepcaoEventoNF(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
             Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRCartaCorrecao.Formatting = Formatting.None
@@ -125,11 +125,11 @@ Public Class CartaCorrecaoWS
             Dim _XmlRetorno As New XmlDocument
                 _XmlRetorno.LoadXml(_CartaCorrecao_sp.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
             Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRCartaCorrecao.Formatting = Formatting.None
@@ -154,11 +154,11 @@ Public Class CartaCorrecaoWS
             Dim _XmlRetorno As New XmlDocument
             _XmlRetorno.LoadXml(_CartaCorrecao_sp.nfeRecepcaoEventoNF(pxmlNFe).OuterXml)
 
-            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) Then
-                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
+                IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\" + pstrIdChaveNFe + "-car-ret.xml"
+            Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
             Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
             xmlWRCartaCorrecao.Formatting = Formatting.None

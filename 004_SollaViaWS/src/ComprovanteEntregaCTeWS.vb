@@ -63,14 +63,14 @@ Public Class ComprovanteEntregaCTeWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
 
             ' Example: folder "C:\com", subfolder "dist" and file name "X" give
             ' "C:\com\dist\X-ret.xml". pstrArquivo must not already end in "-ret", or the suffix
             ' appears twice.
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -105,11 +105,11 @@ Public Class ComprovanteEntregaCTeWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None

@@ -95,14 +95,14 @@ Public Class ConsultaProtocoloWS
             xmlDoc.LoadXml(root.OuterXml)
 
             ' The series folder is created on first use, so a new series needs no setup.
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
             ' Example: communication folder "C:\com", series folder "001" and key "ABC" give
             ' "C:\com\001\ABC-con-sit-nfe.xml". A later query for the same key overwrites that
             ' file, whichever service answered.
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             ' Encoding.UTF8 writes a byte-order mark at the start of the file. With formatting
             ' off, no indentation or line breaks are added.
@@ -144,11 +144,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -184,11 +184,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -224,11 +224,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -266,11 +266,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -306,11 +306,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -346,11 +346,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -386,11 +386,11 @@ Public Class ConsultaProtocoloWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-con-sit-nfe.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None

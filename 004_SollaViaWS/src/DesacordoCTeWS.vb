@@ -68,13 +68,13 @@ Public Class DesacordoCTeWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
 
             ' This uses the same "-ret.xml" suffix as the distribution query. If both are given
             ' the same folder and file name, the later reply overwrites the earlier one.
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None
@@ -114,14 +114,14 @@ Public Class DesacordoCTeWS
 
             xmlDoc.LoadXml(root.OuterXml)
 
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
 
             ' Example: folder "C:\com", subfolder "evt" and file name "Y" give
             ' "C:\com\evt\Y-ret.xml". A repeated event with the same name overwrites the earlier
             ' reply.
-            Dim arquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
             Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
             xmlTW.Formatting = Formatting.None

@@ -88,13 +88,13 @@ Public Class InutilizacaoWS
             ' line throws and no file is written.
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
             ' CreateDirectory also creates any missing parent folders.
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
             ' Example: diretorio_comunicacao "C:\com", pstrDiretorio "inut" and pstrIdChaveNFe
             ' "ID1" give "C:\com\inut\ID1-ret.xml". A later call with the same key overwrites
             ' this file.
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             ' Encoding.UTF8 writes a byte order mark at the start of the file.
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
@@ -130,10 +130,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None
@@ -165,10 +165,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None
@@ -201,10 +201,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None
@@ -236,10 +236,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None
@@ -272,10 +272,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None
@@ -307,10 +307,10 @@ Public Class InutilizacaoWS
 
             Dim xmlRetInut As New System.Xml.XmlDocument
             xmlRetInut.LoadXml(CType(objWS.nfeInutilizacaoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrIdChaveNFe & "-ret.xml"
+            Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
             XmlStreamRetInut.Formatting = System.Xml.Formatting.None

@@ -64,10 +64,10 @@ Public Class ManifestacaoDestinatarioWS
             Dim xmlRet As New System.Xml.XmlDocument
             ' Throws before any file is written if the reply is Nothing or not an XmlElement.
             xmlRet.LoadXml(CType(objWS.nfeDistDFeInteresse(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
             Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
             ' No indentation is added; the file holds the reply without extra whitespace.
             XmlStreamRet.Formatting = System.Xml.Formatting.None
@@ -97,10 +97,10 @@ Public Class ManifestacaoDestinatarioWS
             objWS.ClientCertificates.Add(pinfoCertificado)
             Dim xmlRet As New System.Xml.XmlDocument
             xmlRet.LoadXml(CType(objWS.nfeDistDFeInteresse(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
             Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
             XmlStreamRet.Formatting = System.Xml.Formatting.None
             xmlRet.Save(XmlStreamRet)
@@ -163,10 +163,10 @@ Public Class ManifestacaoDestinatarioWS
             objWS.ClientCertificates.Add(pinfoCertificado)
             Dim xmlRet As New System.Xml.XmlDocument
             xmlRet.LoadXml(CType(objWS.nfeRecepcaoEventoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
             Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
             XmlStreamRet.Formatting = System.Xml.Formatting.None
             xmlRet.Save(XmlStreamRet)
@@ -195,10 +195,10 @@ Public Class ManifestacaoDestinatarioWS
             objWS.ClientCertificates.Add(pinfoCertificado)
             Dim xmlRet As New System.Xml.XmlDocument
             xmlRet.LoadXml(CType(objWS.nfeRecepcaoEventoNF(pxmlNFe), System.Xml.XmlElement).OuterXml)
-            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorio) Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorio)
+            If Not System.IO.Directory.Exists(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio) Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
-            Dim strarquivo As String = diretorio.diretorio_comunicacao & "\" & pstrDiretorio & "\" & pstrArquivo & "-ret.xml"
+            Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
             Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
             XmlStreamRet.Formatting = System.Xml.Formatting.None
             xmlRet.Save(XmlStreamRet)

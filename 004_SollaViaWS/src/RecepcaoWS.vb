@@ -117,14 +117,14 @@ Public Class RecepcaoWS
 
             ' CreateDirectory also creates any missing parent folders under the communication
             ' folder.
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
             ' For example, diretorio_comunicacao "C:\com", folder "001" and key "NFe123" give
             ' "C:\com\001\NFe123-env-lot-ret.xml". The name does not include the environment or
             ' authority, so a later send for the same key and folder overwrites the earlier reply.
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             ' Opening the writer on a file name creates the file or truncates an existing one.
             ' Encoding.UTF8 writes a byte order mark.
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
@@ -167,13 +167,13 @@ Public Class RecepcaoWS
             ' Copied into its own document for saving, as in the NF-e helper.
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
             ' Same naming rule as the NF-e helper. NFC-e and NF-e replies for the same key and
             ' folder share one file.
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -206,11 +206,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -243,11 +243,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -280,11 +280,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -322,11 +322,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -359,11 +359,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -396,11 +396,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -433,11 +433,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)
@@ -470,11 +470,11 @@ Public Class RecepcaoWS
 
             docNFeReturn.LoadXml(oRetorno.OuterXml)
 
-            If Not Directory.Exists(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota) Then
-                Directory.CreateDirectory(diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota)
+            If Not Directory.Exists(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota) Then
+                Directory.CreateDirectory(diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota)
             End If
 
-            strArquivoXml = diretorio.diretorio_comunicacao & "\" & pstrDiretorioSerieNota & "\" & pstrIdChaveNFe & "-env-lot-ret.xml"
+            strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
             xmlTw.Formatting = Formatting.None
             docNFeReturn.Save(xmlTw)

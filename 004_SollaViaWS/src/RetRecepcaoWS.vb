@@ -167,15 +167,15 @@ Public Class RetRecepcaoWS
             oRetDoc.LoadXml(xml.OuterXml)
 
             ' CreateDirectory also creates any missing parent folders of the series folder.
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
             ' The name depends only on the key, not on the environment or endpoint. A later query
             ' for the same key therefore overwrites the earlier reply file. Example:
             ' diretorio_comunicacao "C:\Com", series folder "001" and key "ABC" give
             ' "C:\Com\001\ABC-pro-rec-ret.xml".
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
             ' The file is created or truncated only after the reply has been received and parsed.
             ' A failed call or unparsable reply therefore leaves any previous file untouched.
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
@@ -216,11 +216,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
             oRetDoc.Save(writerxml)
@@ -253,11 +253,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -289,11 +289,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -326,11 +326,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -366,11 +366,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -403,11 +403,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -440,11 +440,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -476,11 +476,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
@@ -513,11 +513,11 @@ Public Class RetRecepcaoWS
             xml = oXmlRetorno.nfeRetAutorizacaoLote(pxmlDadosMsg)
             oRetDoc.LoadXml(xml.OuterXml)
 
-            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota) = False Then
-                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota)
+            If System.IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) = False Then
+                System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
             End If
 
-            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + "\" + pstrDiretorioSerieNota + "\", pstrIdChaveNFe, "-pro-rec-ret.xml")
+            Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
             Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
             writerxml.Formatting = Formatting.None
