@@ -41,7 +41,7 @@ Public Class ConfigCertificado
                 conf.SubjectCertificado = infoCertificado.Subject
                 conf.SemCertificado = False
             Catch ex As Exception
-                If ex.Message.Contains("m_safeCertContext") Then
+                If ex.Message.Contains("m_safeCertContext") Or ex.Message.Contains("Certificate instance is empty") Then
                     conf.SubjectCertificado = Nothing
                     conf.SemCertificado = True
                 End If

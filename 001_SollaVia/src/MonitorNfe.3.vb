@@ -481,21 +481,21 @@ Partial Public Class MonitorNfe
                     ' the subfolder. Otherwise only the base folder is opened.
                     If ConfigDiretorioInfo.criapasta_entrada = 1 Then 'Por Pasta
                         If monitoramentoDataGridView.Rows(e.RowIndex).Cells("downloadnfe").Value = "1" Then
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & Monitoramento.arquivo.ToLower.Replace("_id", "_ID"))
+                            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "Explorer"), ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & Monitoramento.arquivo.ToLower.Replace("_id", "_ID"))
                         ElseIf monitoramentoDataGridView.Rows(e.RowIndex).Cells("comprovanteentregacte").Value = "1" Or
                          monitoramentoDataGridView.Rows(e.RowIndex).Cells("desacordocte").Value = "1" Then
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & DirComunicacao)
+                            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "Explorer"), ConfigDiretorioInfo.diretorio_comunicacao & Path.DirectorySeparatorChar & DirComunicacao)
                         Else
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_entrada & Path.DirectorySeparatorChar & DirComunicacao)
+                            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "Explorer"), ConfigDiretorioInfo.diretorio_entrada & Path.DirectorySeparatorChar & DirComunicacao)
                         End If
 
                     Else
                         If monitoramentoDataGridView.Rows(e.RowIndex).Cells("downloadnfe").Value = "1" Or
                         monitoramentoDataGridView.Rows(e.RowIndex).Cells("comprovanteentregacte").Value = "1" Or
                          monitoramentoDataGridView.Rows(e.RowIndex).Cells("desacordocte").Value = "1" Then
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_comunicacao)
+                            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "Explorer"), ConfigDiretorioInfo.diretorio_comunicacao)
                         Else
-                            Process.Start("Explorer", ConfigDiretorioInfo.diretorio_entrada)
+                            Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "Explorer"), ConfigDiretorioInfo.diretorio_entrada)
                         End If
                     End If
 

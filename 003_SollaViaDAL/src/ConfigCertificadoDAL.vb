@@ -152,7 +152,12 @@ Public Class ConfigCertificadoDAL
             If configcertificado.SubjectCertificado <> String.Empty And pblnSelecionar = False Then
                 objX509Resultados = objX509Collection.Find(X509FindType.FindBySubjectDistinguishedName, configcertificado.SubjectCertificado, False)
             Else
-                objX509Resultados = X509Certificate2UI.SelectFromCollection(col2, "Certificado(s) Digital(is) disponível(is)", "Selecione o certificado digital para uso no aplicativo", X509SelectionFlag.SingleSelection)
+                Try
+                    objX509Resultados = X509Certificate2UI.SelectFromCollection(col2, "Certificado(s) Digital(is) disponível(is)", "Selecione o certificado digital para uso no aplicativo", X509SelectionFlag.SingleSelection)
+                Catch ex As NotImplementedException
+                    ' Mono has no certificate dialog; a plain list offers the same certificates.
+                    objX509Resultados = SelecionaDaColecao(col2, "Certificado(s) Digital(is) disponível(is)")
+                End Try
             End If
 
             If objX509Resultados.Count = 0 Then
@@ -166,6 +171,22 @@ Public Class ConfigCertificadoDAL
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try
+    End Function
+
+    Private Function SelecionaDaColecao(pcolCertificados As X509Certificate2Collection, pstrTitulo As String) As X509Certificate2Collection
+        Dim objResultado As New X509Certificate2Collection
+        Using frmLista As New System.Windows.Forms.Form With {.Text = pstrTitulo, .Width = 600, .Height = 300, .StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen}
+            Dim lstCertificados As New System.Windows.Forms.ListBox With {.Dock = System.Windows.Forms.DockStyle.Fill, .DisplayMember = "Subject"}
+            Dim btnConfirma As New System.Windows.Forms.Button With {.Text = "OK", .Dock = System.Windows.Forms.DockStyle.Bottom, .DialogResult = System.Windows.Forms.DialogResult.OK}
+            For Each objCertificado As X509Certificate2 In pcolCertificados
+                lstCertificados.Items.Add(objCertificado)
+            Next
+            frmLista.Controls.Add(lstCertificados)
+            frmLista.Controls.Add(btnConfirma)
+            frmLista.AcceptButton = btnConfirma
+            If frmLista.ShowDialog() = System.Windows.Forms.DialogResult.OK And lstCertificados.SelectedItem IsNot Nothing Then objResultado.Add(CType(lstCertificados.SelectedItem, X509Certificate2))
+        End Using
+        Return objResultado
     End Function
 
     ''' <summary>
