@@ -6,6 +6,15 @@ Module Ambiente
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "sollavia-" & Guid.NewGuid().ToString("N"))).FullName
     End Sub
 
+    ' No AppDomain do xunit o Mono não lê as Settings do .config (sem assembly de entrada); copia as URLs dele.
+    Public Sub CarregaUrlsDosServicos()
+        Dim configuracoes As Configuration.ApplicationSettingsBase = GetType(SollaVia.WS.RecepcaoWS).Assembly.GetType("SollaVia.WS.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim secao As Configuration.ClientSettingsSection = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).GetSection("applicationSettings/SollaVia.WS.My.MySettings")
+        For Each elemento As Configuration.SettingElement In secao.Settings
+            configuracoes(elemento.Name) = elemento.Value.ValueXml.InnerText
+        Next
+    End Sub
+
     Public Sub ConectaBanco(pintIdPerfil As Integer)
         RalvatraInfo.url_base = "127.0.0.1"
         RalvatraInfo.porta_base = "3306"

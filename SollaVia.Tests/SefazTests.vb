@@ -12,13 +12,8 @@ Public Class SefazTests
     Private ReadOnly diretorio As New ConfigDiretorioInfo
     Private ReadOnly agora As DateTime = DateTime.Now
 
-    ' No AppDomain do xunit o Mono não lê as Settings do .config (sem assembly de entrada); copia as URLs dele.
     Shared Sub New()
-        Dim configuracoes As Configuration.ApplicationSettingsBase = GetType(RecepcaoWS).Assembly.GetType("SollaVia.WS.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        Dim secao As Configuration.ClientSettingsSection = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).GetSection("applicationSettings/SollaVia.WS.My.MySettings")
-        For Each elemento As Configuration.SettingElement In secao.Settings
-            configuracoes(elemento.Name) = elemento.Value.ValueXml.InnerText
-        Next
+        CarregaUrlsDosServicos()
     End Sub
 
     Public Sub New()
