@@ -291,6 +291,8 @@ Partial Public Class MonitorNfe
 
                     dataSet.ReadXml(Directory.GetCurrentDirectory() & Path.DirectorySeparatorChar & "log_" & pstrTipo & Path.DirectorySeparatorChar & pstrArquivo & "_" & pstrTipo & ".xml")
 
+                    ' O Mono tira as colunas ao trocar o DataSource; sem gerá-las de novo a grade volta vazia.
+                    plogDataGridView.AutoGenerateColumns = True
                     SetDataSource(plogDataGridView, dataSet, pstrTipo, String.Empty)
 
                     plogDataGridView.ReadOnly = True

@@ -6,6 +6,10 @@ Partial Public Class MonitorNfe
 
     Private Sub MonitorNfe_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
+        ' O Mono repete o Load a cada recriação da janela (ShowInTaskbar muda); o .NET o executa uma vez.
+        Static blnCarregado As Boolean
+        If blnCarregado Then Exit Sub Else blnCarregado = True
+
         MenuIcone()
 
         ' The form starts hidden and off the taskbar.

@@ -346,6 +346,16 @@ Partial Public Class MonitorNfe
         Monitoramento = New MonitoramentoInfo
     End Sub
 
+    ' O DataGridView do Mono apaga as linhas selecionadas com Delete sem levantar UserDeletingRow; a linha recusada sai da seleção.
+    Private Sub monitoramentoDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles monitoramentoDataGridView.KeyDown
+        If e.KeyCode <> Keys.Delete Or Environment.OSVersion.Platform <> PlatformID.Unix Then Exit Sub
+        For Each objLinha As DataGridViewRow In monitoramentoDataGridView.SelectedRows.Cast(Of DataGridViewRow).ToList()
+            Dim args As New DataGridViewRowCancelEventArgs(objLinha)
+            monitoramentoDataGridView_UserDeletingRow(sender, args)
+            objLinha.Selected = Not args.Cancel
+        Next
+    End Sub
+
     Private Sub monitoramentoDataGridView_SelectionChanged(sender As Object, e As EventArgs) Handles monitoramentoDataGridView.SelectionChanged
         ' Only a single selected row updates Monitoramento. With several rows selected, the
         ' previous value stays.

@@ -360,9 +360,9 @@ Partial Public Class MonitorNfe
                 stLogSistema.ID = CStr(1014)
                 stLogSistema.Descricao = "Ambiente Estadual: " & pstrRetornoWebService
                 bllLogSistema.BancoDados(stLogSistema)
-            ElseIf pstrRetornoEnvioXMLWebService = "105" Then
-                ' Code 105 only records the processing state in the NF-e log; no notification or
-                ' system log entry is written for it.
+            ElseIf pstrRetornoEnvioXMLWebService = "103" Or pstrRetornoEnvioXMLWebService = "105" Then
+                ' Codes 103 and 105 only record the processing state in the NF-e log; no
+                ' notification or system log entry is written for them.
                 LogNFe(Path.GetFileNameWithoutExtension(pstrArq), pintNotaFiscal, pintSerie, pstrWebService, enuTipoLogNFe.ProcessandoEnviadoRFB)
             ElseIf pstrRetornoEnvioXMLWebService = "108" Or pstrRetornoEnvioXMLWebService = "109" Then
                 ' For codes 108 and 109 the database log ID depends on which contingency flag is

@@ -228,6 +228,8 @@ Public Class ConfigContaEmailDAL
             Throw New Exception(ex.Message)
 
         Finally
+            ' No Mono o Dispose da mensagem não fecha os anexos; sem isto o XML anexado fica preso.
+            pMailMessage.Attachments.Dispose()
             pMailMessage.Dispose()
 
         End Try

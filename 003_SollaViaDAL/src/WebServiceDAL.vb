@@ -591,10 +591,9 @@ Public Class WebServiceDAL : Implements IWebService
                         If Not String.IsNullOrEmpty(pstrnRec) Then Exit For
                     Next
                     Dim procCancelamentoprot As New XmlDocument : procCancelamentoprot.Load(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-con-sit-nfe.xml")
-                    ' The recovered event is taken by position: child 9 of the consultation
-                    ' root, then its child 1. A different element order in the consultation
-                    ' reply picks the wrong node.
-                    Dim procCancelamento As New XmlDocument : procCancelamento.LoadXml("<?xml version=""1.0"" encoding=""UTF-8""?><procEventoNfe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00""><retEnvEvento>" + procCancelamentoprot.DocumentElement.ChildNodes.Item(9).ChildNodes.Item(1).OuterXml + "</retEnvEvento></procEventoNfe>")
+                    ' The recovered event is taken by position: the last procEventoNFe of the
+                    ' consultation root (the cancellation), then its child 1, the retEvento.
+                    Dim procCancelamento As New XmlDocument : procCancelamento.LoadXml("<?xml version=""1.0"" encoding=""UTF-8""?><procEventoNfe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00""><retEnvEvento>" + procCancelamentoprot.DocumentElement.LastChild.ChildNodes.Item(1).OuterXml + "</retEnvEvento></procEventoNfe>")
                     ' Other cancellation rows for this key that already hold 135 are suspended
                     ' before this row is updated. Only one active cancellation row keeps the
                     ' protocol.
@@ -1174,9 +1173,9 @@ Public Class WebServiceDAL : Implements IWebService
             If Not System.IO.File.Exists(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml") Then Return String.Empty
             dst.ReadXml(pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ret.xml")
             Dim strUpdateEnvio As String = String.Empty
-            ' Request and response XML are stored only for 135 and 136. Every result still
+            ' Request and response XML are stored only for 137 and 138. Every result still
             ' updates status, reason and statussolicitacao.
-            If (Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "135" Or Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "136") Then
+            If (Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "138" Or Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "137") Then
                 Dim xmlDocPedido As New XmlDocument
                 xmlDocPedido.Load(pdiretorio.diretorio_envio + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-ped.xml")
                 Dim xmlDocRetorno As New XmlDocument
@@ -1194,9 +1193,9 @@ Public Class WebServiceDAL : Implements IWebService
             Dim objDbCommandAtualizar As MySqlCommand = DataBase.CriarCommand(strSQLAtualizar, "app_user", "DB_PASSWORD_PLACEHOLDER")
             objDbCommandAtualizar.Parameters.AddWithValue("@cStat", Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")))
             Call DataBase.ExecuteNonQuery(objDbCommandAtualizar)
-            ' Only 135 extracts documents. Entry x is written to -comprovante{x}.xml, for
+            ' Only 138 extracts documents. Entry x is written to -comprovante{x}.xml, for
             ' example -comprovante0.xml and -comprovante1.xml.
-            If (Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "135") Then
+            If (Convert.ToString(dst.Tables("retDistDFeInt").Rows(0).Item("cStat")) = "138") Then
                 For x As Integer = 0 To dst.Tables("docZip").Rows.Count - 1
                     Dim strDocumentoGeracao As String = String.Empty
                     Dim byteDocu As Byte() = Convert.FromBase64String(dst.Tables("docZip").Rows.Item(x).Item("docZip_Text"))
@@ -1239,27 +1238,6 @@ Public Class WebServiceDAL : Implements IWebService
             Dim objDbCommandAtualizar As MySqlCommand = DataBase.CriarCommand(strSQLAtualizar, "app_user", "DB_PASSWORD_PLACEHOLDER")
             objDbCommandAtualizar.Parameters.AddWithValue("@cStat", Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat")))
             Call DataBase.ExecuteNonQuery(objDbCommandAtualizar)
-            ' Documents are extracted only on 135, each to its own numbered file.
-            If (Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat")) = "135") Then
-                For x As Integer = 0 To dst.Tables("docZip").Rows.Count - 1
-                    Dim strDocumentoGeracao As String = String.Empty
-                    Dim byteDocu As Byte() = Convert.FromBase64String(dst.Tables("docZip").Rows.Item(x).Item("docZip_Text"))
-                    Using objGzipStream As New MemoryStream(byteDocu)
-                        Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
-                            Using sr As New StreamReader(objGeraXML)
-                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-comprovante" + x.ToString + ".xml"
-                                If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
-                                Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
-                                Dim xmlDocGerado As New XmlDocument
-                                objXmlTextWriterGerado.Formatting = Formatting.None
-                                xmlDocGerado.LoadXml(sr.ReadToEnd())
-                                xmlDocGerado.Save(objXmlTextWriterGerado)
-                                objXmlTextWriterGerado.Close()
-                            End Using
-                        End Using
-                    End Using
-                Next
-            End If
             Return Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat"))
         Catch ex As Exception
             Throw New Exception(ex.Message)

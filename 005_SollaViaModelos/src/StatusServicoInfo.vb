@@ -7,7 +7,7 @@ Public Class StatusServicoInfo
     Public Property cUF As String
     Public Property dhRecbto As String
     Public Property tMed As String
-    Public Property dhRetorno As String
+    Public Property dhRetorno As String = String.Empty
     Public Property xObs As String
     Public Property tpWebService As String
     Public Property dhUltimaCons As Date
