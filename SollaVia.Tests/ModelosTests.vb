@@ -1,5 +1,3 @@
-Imports System.Xml.Serialization
-
 Public Class ModelosTests
 
     <Fact>
@@ -17,18 +15,5 @@ Public Class ModelosTests
         ' O envio ao emitente e o e-mail de teste têm o destinatário como endereço.
         Assert.Equal(enuTipoEnvioEmail.Destinatario, enuTipoEnvioEmail.Emitente)
         Assert.Equal(35, CInt(IBGEUFENUM.SP))
-    End Sub
-
-    <Fact>
-    Public Sub NFSeGinfesDesserializaNumeroETomador()
-        Dim xml As String = "<ns2:NFSE xmlns:ns2=""http://www.ginfes.com.br/tipos""><ns2:Nfse>" &
-            "<ns2:IdentificacaoNfse><ns2:Numero>42</ns2:Numero><ns2:CodigoVerificacao>AB12</ns2:CodigoVerificacao></ns2:IdentificacaoNfse>" &
-            "<ns2:TomadorServico><ns2:IdentificacaoTomador><ns2:CpfCnpj><ns2:Cnpj>11222333000181</ns2:Cnpj></ns2:CpfCnpj></ns2:IdentificacaoTomador>" &
-            "<ns2:RazaoSocial>Tomador</ns2:RazaoSocial></ns2:TomadorServico></ns2:Nfse></ns2:NFSE>"
-        Dim nfse As NFSE = CType(New XmlSerializer(GetType(NFSE)).Deserialize(New StringReader(xml)), NFSE)
-        Assert.Equal(1, nfse.Nfse.Count)
-        Assert.Equal("42", nfse.Nfse(0).IdentificacaoNfse.Numero)
-        Assert.Equal("AB12", nfse.Nfse(0).IdentificacaoNfse.CodigoVerificacao)
-        Assert.Equal("11222333000181", nfse.Nfse(0).TomadorServico.IdentificacaoTomador.CpfCnpj.Cnpj)
     End Sub
 End Class

@@ -6,7 +6,7 @@ Module Comum
     Private ReadOnly Motivos As New Dictionary(Of String, String) From {
         {"100", "Autorizado o uso da NF-e"}, {"101", "Cancelamento de NF-e homologado"},
         {"102", "Inutilizacao de numero homologado"}, {"103", "Lote recebido com sucesso"},
-        {"104", "Lote processado"}, {"105", "Lote em processamento"}, {"106", "Lote nao localizado"},
+        {"104", "Lote processado"}, {"106", "Lote nao localizado"},
         {"107", "Servico em Operacao"}, {"128", "Lote de Evento Processado"},
         {"135", "Evento registrado e vinculado a NF-e"}, {"136", "Evento registrado, mas nao vinculado a NF-e"},
         {"137", "Nenhum documento localizado"}, {"138", "Documento localizado"},

@@ -9,7 +9,6 @@ End Class
 
 Friend Class Lote
     Public Recibo, UF, DataRecebimento As String
-    Public Recebido As DateTime
     Public Protocolos As New List(Of String)
 End Class
 
@@ -52,7 +51,7 @@ Module NFe
         Try
             Dim colNFe As List(Of XmlElement) = Filhos(pPedido.Documento).Where(Function(x) x.LocalName = "NFe").ToList()
             Dim strUF As String = If(colNFe.Count > 0, Campo(colNFe(0), "infNFe/ide/cUF"), "35")
-            Dim objLote As New Lote With {.UF = strUF, .DataRecebimento = Agora(), .Recebido = DateTime.Now}
+            Dim objLote As New Lote With {.UF = strUF, .DataRecebimento = Agora()}
             Dim strCodigo As String = "103"
             If colNFe.Count = 0 Then
                 strCodigo = "225"
@@ -132,8 +131,6 @@ Module NFe
                 strCodigo = "252"
             ElseIf Not Lotes.TryGetValue(strRecibo, objLote) Then
                 strCodigo = "106"
-            ElseIf (DateTime.Now - objLote.Recebido).TotalSeconds < intSegundosProcessamento Then
-                strCodigo = "105"
             End If
             ' The program takes ChildNodes(7) as protNFe: tpAmb, verAplic, nRec, cStat, xMotivo, cUF, dhRecbto come first.
             Return Abrir("retConsReciNFe", "4.00") & Aplicacao(pPedido) & E("nRec", strRecibo) & Situacao(strCodigo) & E("cUF", Left(strRecibo, 2)) &

@@ -17,11 +17,8 @@ Module Servidor
         {"CTeDistribuicaoDFe", {"distDFeInt", "retDistDFeInt"}},
         {"CteRecepcaoEvento", {"eventoCTe", "retEventoCTe"}}}
 
-    Friend intSegundosProcessamento As Integer
-
     Sub Main(pArgumentos As String())
         Dim intPorta As Integer = If(pArgumentos.Length > 0, CInt(pArgumentos(0)), 8780)
-        If pArgumentos.Length > 1 Then intSegundosProcessamento = CInt(pArgumentos(1))
         Dim objOuvinte As New HttpListener
         objOuvinte.Prefixes.Add("http://localhost:" & intPorta & "/")
         objOuvinte.Prefixes.Add("http://127.0.0.1:" & intPorta & "/")
