@@ -57,12 +57,15 @@ Public Class ManifestacaoDestinatarioTests
     End Sub
 
     <Fact>
-    Public Sub EventoRejeitadoSaiDaFilaComARejeicao()
+    Public Sub EventoRejeitadoFicaSuspensoComARejeicao()
         Dim strChave As String = Chave(NovoNumero())
         Sql("insert into nferecepcaoevento (id_perfil_cliente, chavenfe, tipoambiente, tipoevento, cnpjdestinatario) values (@id, @p1, '2', '210200', @p2)",
             strChave.Substring(0, 43) & (Val(strChave.Substring(43)) + 1) Mod 10)
         ExecutaJob("ReprocessandoNFe", pastas)
         Assert.Equal("2|236", Sql("select concat(statussolicitacao, '|', statusretorno) from nferecepcaoevento where id_perfil_cliente = @id"))
+        File.Delete(Directory.GetFiles(pastas.diretorio_comunicacao, "RecepcaoEvento_*-ret.xml", SearchOption.AllDirectories).Single())
+        ExecutaJob("ReprocessandoNFe", pastas)
+        Assert.Empty(Directory.GetFiles(pastas.diretorio_comunicacao, "RecepcaoEvento_*-ret.xml", SearchOption.AllDirectories))
     End Sub
 
     Private Function Sql(pstrComando As String, Optional pstrValor As String = "") As String
