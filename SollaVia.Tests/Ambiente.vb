@@ -13,12 +13,16 @@ Module Ambiente
 
     ' No AppDomain do xunit o Mono não lê as Settings do .config (sem assembly de entrada); copia as URLs dele.
     Public Sub CarregaUrlsDosServicos()
-        Dim configuracoes As Configuration.ApplicationSettingsBase = GetType(SollaVia.WS.RecepcaoWS).Assembly.GetType("SollaVia.WS.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim configuracoes As Configuration.ApplicationSettingsBase = UrlsDosServicos()
         Dim secao As Configuration.ClientSettingsSection = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None).GetSection("applicationSettings/SollaVia.WS.My.MySettings")
         For Each elemento As Configuration.SettingElement In secao.Settings
             configuracoes(elemento.Name) = elemento.Value.ValueXml.InnerText
         Next
     End Sub
+
+    Public Function UrlsDosServicos() As Configuration.ApplicationSettingsBase
+        Return GetType(SollaVia.WS.RecepcaoWS).Assembly.GetType("SollaVia.WS.My.MySettings").GetProperty("Default").GetValue(Nothing)
+    End Function
 
     ' Chama um job privado de MonitorNfe como o worker do programa chama; os ícones vêm de Resources da pasta de trabalho.
     Public Sub ExecutaJob(pstrJob As String, ParamArray pArgumentos() As Object)

@@ -68,6 +68,20 @@ Public Class ManifestacaoDestinatarioTests
         Assert.Empty(Directory.GetFiles(pastas.diretorio_comunicacao, "RecepcaoEvento_*-ret.xml", SearchOption.AllDirectories))
     End Sub
 
+    <Fact>
+    Public Sub ComprovanteQueNaoChegaAoServicoFicaSuspenso()
+        Const SERVICO As String = "SollaVia_WS_CTeDistribuicaoDFe_cte_homologacao_an_CTeDistribuicaoDFe"
+        Dim strUrl As String = UrlsDosServicos()(SERVICO)
+        Sql("insert into ctecomprovanteentrega (id_perfil_cliente, tipoambiente, nsu) values (@id, 2, '000000000000000')")
+        UrlsDosServicos()(SERVICO) = "http://127.0.0.1:9/CTeDistribuicaoDFe.asmx"
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() ExecutaJob("ReprocessandoNFe", pastas))
+        Finally
+            UrlsDosServicos()(SERVICO) = strUrl
+        End Try
+        Assert.Equal("4", Sql("select statussolicitacao from ctecomprovanteentrega where id_perfil_cliente = @id"))
+    End Sub
+
     Private Function Sql(pstrComando As String, Optional pstrValor As String = "") As String
         Dim cmd = DataBase.CriarCommand(pstrComando, "sollavia", "sollavia")
         cmd.Parameters.AddWithValue("@id", idPerfil)

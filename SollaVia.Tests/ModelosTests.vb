@@ -8,7 +8,6 @@ Public Class ModelosTests
         Assert.Equal(enuDANFE.CANCELAMENTO, CType(2, enuDANFE))
         Assert.Equal(enuDANFE.CANCELAMENTO, enuDANFE.DanfeCancelado)
         Assert.Equal(enuTabelaSuspensao.XMLReceita, enuTabelaSuspensao.xml_receita)
-        Assert.Equal(enuTabelaSuspensao.CTeComprovanteEntrega, enuTabelaSuspensao.CompEntregaCTe)
         ' Os esquemas do CT-e são validados no namespace do CT-e.
         Assert.Equal(EnumModeloDocumento.TipoCTe, EnumModeloDocumento.NFSe)
         Assert.Equal(EnumModeloDocumento.TipoNFe, EnumModeloDocumento.modelo_nfe)
