@@ -39,7 +39,7 @@ Public Class CancelamentoInutilizacaoCCeTests
 
         Dim dtPrimeiro As DataTable = Linha(intPrimeiro)
         Assert.Equal(135, dtPrimeiro.Rows(0)("nfe_retorno_status"))
-        Assert.True(File.Exists(Path.Combine(diretorio.diretorio_entrada, "NFe" & strChave & "_v1.00-procCancNFe.xml")))
+        Assert.Equal("Cancelamento pedido pelo cliente", EventoAssinado("NFe" & strChave & "_v1.00-procCancNFe.xml")("detEvento", NS)("xJust", NS).InnerText)
 
         ' O mesmo pedido outra vez: o stand-in responde 573 e o programa recupera o cancelamento original pela consulta, que já diz 101.
         Dim intSegundo As Integer = Pendente(1, intNumero, strChave, strPedido)
@@ -78,10 +78,22 @@ Public Class CancelamentoInutilizacaoCCeTests
         ExecutaJob("ReprocessandoNFe", diretorio)
 
         Assert.Equal(135, Linha(intId).Rows(0)("nfe_retorno_status"))
+        Assert.Contains("CLIENTE FINAL LTDA", EventoAssinado("NFe" & strChave & "_v1.00-procEventoNFe.xml")("detEvento", NS)("xCorrecao", NS).InnerText)
         Dim strPdf As String = Path.Combine(diretorio.diretorio_entrada, "NFe" & strChave & "_v1.00-procEventoNFe.pdf")
         Assert.Contains("CLIENTE FINAL LTDA", Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(strPdf)))
         Assert.Contains(Directory.GetFiles("/tmp/sollavia-smtp").Select(Function(f) File.ReadAllText(f)), Function(m) m.Contains("cliente" & RalvatraInfo.id_perfil_cliente & "@") AndAlso m.Contains(Path.GetFileName(strPdf)))
     End Sub
+
+    ' O procEventoNfe gravado: o evento enviado, com a assinatura que confere, seguido do retorno 135; devolve o seu infEvento.
+    Private Function EventoAssinado(pstrArquivo As String) As Xml.XmlElement
+        Dim xmlProc As New Xml.XmlDocument
+        xmlProc.Load(Path.Combine(diretorio.diretorio_entrada, pstrArquivo))
+        Dim assinatura As New Security.Cryptography.Xml.SignedXml(xmlProc)
+        assinatura.LoadXml(xmlProc.DocumentElement("evento", NS)("Signature", "http://www.w3.org/2000/09/xmldsig#"))
+        Assert.True(assinatura.CheckSignature(certificado, True))
+        Assert.Equal("135", xmlProc.GetElementsByTagName("cStat", NS).Cast(Of Xml.XmlNode).Last().InnerText)
+        Return xmlProc.DocumentElement("evento", NS)("infEvento", NS)
+    End Function
 
     ' Pedido de inutilização como o ERP grava: "?" na frente, Id e cUF a preencher pelo programa.
     Private Function Inutilizacao(pintInicio As Integer, pintFim As Integer) As String

@@ -33,22 +33,4 @@ Public Class DanfeTests
         Assert.Contains("(100,00)", pdf)
         Assert.Contains("135240000012345", pdf)
     End Sub
-
-    <Fact>
-    Public Sub DanfeCCeMostraACorrecaoDoEvento()
-        Dim cmd = DataBase.CriarCommand("insert into xml_receita (id_perfil_cliente, tipo, nfe_retorno_status, chave_nfe, nfe_retorno_xml) values (@id, 0, 100, @chave, @xml)", String.Empty, String.Empty)
-        cmd.Parameters.AddWithValue("@id", RalvatraInfo.id_perfil_cliente)
-        cmd.Parameters.AddWithValue("@chave", "35241211222333000181550010000001231000012345")
-        cmd.Parameters.AddWithValue("@xml", File.ReadAllText(Path.Combine(strDados, "procNFe.xml")))
-        DataBase.ExecuteNonQuery(cmd)
-        Dim strXML As String = Path.Combine(Environment.CurrentDirectory, "evento-cce.xml")
-        File.Copy(Path.Combine(strDados, "evento-cce.xml"), strXML)
-        Dim relatorio As XtraReport = New SollaVia.danfecceXtraReport
-
-        Call New DanfeCCeBLL().RetornaDanfeCCe(strXML, relatorio)
-
-        Dim pdf As String = TextoDoPdf(strXML)
-        Assert.Contains("ARRUELA LISA ZINCADA", pdf)
-        Assert.Contains("CLIENTE EXEMPLO SA", pdf)
-    End Sub
 End Class

@@ -63,7 +63,7 @@ Public Class DanfeCCeDAL : Implements IDanfeCCe
             ' @nProt is added only when the SQL refers to it, so both checks must test the same
             ' condition.
             If Not dsXMLCCe.Tables("infEvento").Columns("nProt") Is Nothing Then
-                cmm.Parameters.AddWithValue("@nProt", dsXMLCCe.Tables("infEvento").Rows(0)("nProt").ToString())
+                cmm.Parameters.AddWithValue("@nProt", dsXMLCCe.Tables("infEvento").Select("nProt is not null")(0)("nProt").ToString())
 
             End If
 
@@ -599,7 +599,7 @@ Public Class DanfeCCeDAL : Implements IDanfeCCe
             ElseIf penuCampo = enuDANFECCe.infProt_nProt Then
                 If Not pdsDataSet.Tables("infEvento") Is Nothing Then
                     If Not pdsDataSet.Tables("infEvento").Columns("nProt") Is Nothing Then
-                        objReturn = pdsDataSet.Tables("infEvento").Rows(0)("nProt")
+                        objReturn = pdsDataSet.Tables("infEvento").Select("nProt is not null")(0)("nProt")
 
                     End If
                 End If
@@ -608,7 +608,7 @@ Public Class DanfeCCeDAL : Implements IDanfeCCe
                 objReturn = Nothing
                 If Not pdsDataSet.Tables("infEvento") Is Nothing Then
                     If Not pdsDataSet.Tables("infEvento").Columns("dhRegEvento") Is Nothing Then
-                        objReturn = pdsDataSet.Tables("infEvento").Rows(0)("dhRegEvento")
+                        objReturn = pdsDataSet.Tables("infEvento").Select("dhRegEvento is not null")(0)("dhRegEvento")
 
                     End If
                 End If

@@ -1295,7 +1295,7 @@ Public Class WebServiceDAL : Implements IWebService
                 strXmlAutorizado = "<?xml version=""1.0"" encoding=""UTF-8""?>" +
                     "<procEventoNfe versao=""" + pstrVersao + """ xmlns= ""http://www.portalfiscal.inf.br/nfe"">" +
                     " <evento xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""" + pstrVersao + """>" +
-                    xmlDocPedido.DocumentElement.FirstChild.OuterXml.Replace("xmlns=""http://www.portalfiscal.inf.br/nfe""", String.Empty) + "</evento>" +
+                    xmlDocPedido.DocumentElement.LastChild.InnerXml.Replace("xmlns=""http://www.portalfiscal.inf.br/nfe""", String.Empty) + "</evento>" +
                     xmlDocRetorno.DocumentElement.OuterXml +
                     "</procEventoNfe>"
             ElseIf pintTipoNFe = 2 Then
