@@ -35,9 +35,6 @@ Module Ambiente
                 GetType(SollaVia.MonitorNfe).GetMethod(pstrJob, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(monitor, pArgumentos)
             Catch ex As Reflection.TargetInvocationException
                 Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-            Finally
-                ' No Mono o NotifyIcon não entra no container do form: é descartado aqui, com o display aberto, e não na finalização.
-                CType(GetType(SollaVia.MonitorNfe).GetProperty("msgNotifyIcon", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(monitor), IDisposable).Dispose()
             End Try
         End Using
     End Sub

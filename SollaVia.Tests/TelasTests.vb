@@ -68,9 +68,6 @@ Public Class TelasTests
     Private Shared Function Monitor() As SollaVia.MonitorNfe
         Monitor = New SollaVia.MonitorNfe
         CType(Membro(Monitor, "verificacaoTimer"), Timer).Stop()
-        ' O NotifyIcon do Mono não entra no container do formulário; sem isto o finalizador o remove da bandeja com o X já fechado.
-        Dim icone As NotifyIcon = Membro(Monitor, "msgNotifyIcon")
-        AddHandler Monitor.Disposed, Sub() icone.Dispose()
     End Function
 
     Private Shared Sub Clica(pMonitor As SollaVia.MonitorNfe, pstrItem As String)

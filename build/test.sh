@@ -5,7 +5,7 @@ cd "$(dirname "$0")/.."
 dotnet build SollaVia.sln -nologo -v q -clp:ErrorsOnly
 bash build/servicos.sh
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-export LANG=pt_BR.UTF-8
+export LANG=pt_BR.UTF-8 FONTCONFIG_FILE="$PWD/build/fontes.conf"
 x=""; [ -n "$DISPLAY" ] || x="xvfb-run -a"
 set +e
 $x mono "$runner" SollaVia.Tests/bin/Debug/SollaVia.Tests.dll -parallel none -xml build/resultado.xml

@@ -86,6 +86,7 @@ Partial Public Class MonitorNfe
             ' container can be Nothing when no designer component needed one.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
+                msgNotifyIcon.Dispose()
             End If
         Finally
             ' This is inside Finally so the base form still releases its handle even if disposing

@@ -64,7 +64,7 @@ Partial Class Sobre
         Me.compiladoLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.compiladoLabel.Location = New System.Drawing.Point(192, 62)
         Me.compiladoLabel.Name = "compiladoLabel"
-        Me.compiladoLabel.Size = New System.Drawing.Size(172, 11)
+        Me.compiladoLabel.Size = New System.Drawing.Size(172, 13)
         Me.compiladoLabel.TabIndex = 15
         Me.compiladoLabel.Text = "22/12/2010 13:46"
         Me.compiladoLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
