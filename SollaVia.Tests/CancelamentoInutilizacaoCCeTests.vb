@@ -128,7 +128,9 @@ Public Class CancelamentoInutilizacaoCCeTests
 
     Private Function Pendente(pintTipo As Integer, pintNumero As Integer, pstrChave As String, pstrXml As String) As Integer
         Executa("insert into xml_receita (id_perfil_cliente, tipo, nota_fiscal, nf_serie, chave_nfe, tipo_ambiente, nfe_envio_xml) values (@id, @a, @b, 1, @c, '2', @d)", pintTipo, pintNumero, pstrChave, pstrXml)
-        Return CInt(DataBase.ExecuteScalar(DataBase.CriarCommand("select max(id_xml_receita) from xml_receita where id_perfil_cliente = " & RalvatraInfo.id_perfil_cliente, String.Empty, String.Empty)))
+        Dim cmd = DataBase.CriarCommand("select max(id_xml_receita) from xml_receita where id_perfil_cliente = @id", String.Empty, String.Empty)
+        cmd.Parameters.AddWithValue("@id", RalvatraInfo.id_perfil_cliente)
+        Return CInt(DataBase.ExecuteScalar(cmd))
     End Function
 
     Private Function Linha(pintId As Integer) As DataTable

@@ -1238,6 +1238,27 @@ Public Class WebServiceDAL : Implements IWebService
             Dim objDbCommandAtualizar As MySqlCommand = DataBase.CriarCommand(strSQLAtualizar, "app_user", "DB_PASSWORD_PLACEHOLDER")
             objDbCommandAtualizar.Parameters.AddWithValue("@cStat", Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat")))
             Call DataBase.ExecuteNonQuery(objDbCommandAtualizar)
+            ' Documents are extracted only on 135, each to its own numbered file.
+            If (Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat")) = "135") AndAlso dst.Tables("docZip") IsNot Nothing Then
+                For x As Integer = 0 To dst.Tables("docZip").Rows.Count - 1
+                    Dim strDocumentoGeracao As String = String.Empty
+                    Dim byteDocu As Byte() = Convert.FromBase64String(dst.Tables("docZip").Rows.Item(x).Item("docZip_Text"))
+                    Using objGzipStream As New MemoryStream(byteDocu)
+                        Using objGeraXML As New System.IO.Compression.GZipStream(objGzipStream, CompressionMode.Decompress)
+                            Using sr As New StreamReader(objGeraXML)
+                                strDocumentoGeracao = pdiretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorio + Path.DirectorySeparatorChar + pstrArquivo + "-comprovante" + x.ToString + ".xml"
+                                If System.IO.File.Exists(strDocumentoGeracao) Then System.IO.File.Delete(strDocumentoGeracao)
+                                Dim objXmlTextWriterGerado As New XmlTextWriter(strDocumentoGeracao, New System.Text.UTF8Encoding)
+                                Dim xmlDocGerado As New XmlDocument
+                                objXmlTextWriterGerado.Formatting = Formatting.None
+                                xmlDocGerado.LoadXml(sr.ReadToEnd())
+                                xmlDocGerado.Save(objXmlTextWriterGerado)
+                                objXmlTextWriterGerado.Close()
+                            End Using
+                        End Using
+                    End Using
+                Next
+            End If
             Return Convert.ToString(dst.Tables("infEvento").Rows(0).Item("cStat"))
         Catch ex As Exception
             Throw New Exception(ex.Message)

@@ -1,6 +1,6 @@
 ' Stand-in for the SEFAZ NF-e/CT-e web services, the translator SOAP service and the public-IP
 ' echo: one HttpListener on http://localhost:PORT/<original host>/<original path>, GET /ip.
-' Usage: mono Sefaz.exe [port, default 8780] [seconds a lote stays "em processamento", default 0]
+' Usage: mono Sefaz.exe [port, default 8780]
 Module Servidor
     Private Const NS_SOAP12 As String = "http://www.w3.org/2003/05/soap-envelope"
     Private Const NS_SOAP11 As String = "http://schemas.xmlsoap.org/soap/envelope/"
