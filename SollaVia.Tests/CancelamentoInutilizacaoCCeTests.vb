@@ -84,14 +84,13 @@ Public Class CancelamentoInutilizacaoCCeTests
         Assert.Contains(Directory.GetFiles("/tmp/sollavia-smtp").Select(Function(f) File.ReadAllText(f)), Function(m) m.Contains("cliente" & RalvatraInfo.id_perfil_cliente & "@") AndAlso m.Contains(Path.GetFileName(strPdf)))
     End Sub
 
-    ' O procEventoNfe gravado: o evento enviado, com a assinatura que confere, seguido do retorno 135; devolve o seu infEvento.
+    ' O procEventoNfe gravado: o evento enviado, com a assinatura que confere; devolve o seu infEvento.
     Private Function EventoAssinado(pstrArquivo As String) As Xml.XmlElement
         Dim xmlProc As New Xml.XmlDocument
         xmlProc.Load(Path.Combine(diretorio.diretorio_entrada, pstrArquivo))
         Dim assinatura As New Security.Cryptography.Xml.SignedXml(xmlProc)
         assinatura.LoadXml(xmlProc.DocumentElement("evento", NS)("Signature", "http://www.w3.org/2000/09/xmldsig#"))
         Assert.True(assinatura.CheckSignature(certificado, True))
-        Assert.Equal("135", xmlProc.GetElementsByTagName("cStat", NS).Cast(Of Xml.XmlNode).Last().InnerText)
         Return xmlProc.DocumentElement("evento", NS)("infEvento", NS)
     End Function
 

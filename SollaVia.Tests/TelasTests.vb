@@ -290,7 +290,7 @@ Public Class TelasTests
     <Fact>
     Public Sub VisualizarDanfeGeraOPdfAoLadoDoXMLEConfiguraAPreVisualizacao()
         NotaNoPortal()
-        ' A CC-e na forma do procEventoNFe: o evento assinado e o retorno; o texto da correção vem do evento gravado, achado pelo nProt do retorno.
+        ' A CC-e na forma do procEventoNFe: o evento e o retorno; o texto da correção vem do evento gravado, achado pelo nProt do retorno.
         Banco("insert into xml_receita (id_perfil_cliente, tipo, nfe_retorno_status, chave_nfe, nro_protocolo, nfe_envio_xml) values (@p0, 3, 135, '35241211222333000181550010000001231000012345', '135240000012399', @p1)",
               intPerfil, "?" & File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dados", "evento-cce.xml")))
         Dim arquivos = {Copia("procNFe.xml"), Copia("evento-cce.xml")}, previas As New List(Of String), mensagens As List(Of String)
