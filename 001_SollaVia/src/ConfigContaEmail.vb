@@ -88,7 +88,8 @@ Public Class ConfigContaEmail
                     ' The extension comes from the dialog's file name. After loading, that name is
                     ' the previously saved signature path.
                     strpathassinatura = Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & "email" & Path.DirectorySeparatorChar & "assinatura" & fileinfo.Extension
-                    bmp.Save(strpathassinatura)
+                    bmp.Save(strpathassinatura, assinaturaPictureBox.Image.RawFormat)
+                    bmp.Dispose()
                     infoconfigcontaemail.assinaturaimagem = strpathassinatura
                 End If
             ElseIf textoRadioButton.Checked Then
@@ -103,9 +104,11 @@ Public Class ConfigContaEmail
 
     Private Sub selecionaimagemButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles selecionaimagemButton.Click
         If assinaturaOpenFileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim imagemanterior As Image = assinaturaPictureBox.Image
             assinaturaPictureBox.Image = Nothing
+            If imagemanterior IsNot Nothing Then imagemanterior.Dispose()
             assinaturaPictureBox.Refresh()
-            assinaturaPictureBox.Image = Image.FromFile(assinaturaOpenFileDialog.FileName.ToString)
+            assinaturaPictureBox.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(assinaturaOpenFileDialog.FileName.ToString)))
         End If
     End Sub
 
@@ -127,9 +130,11 @@ Public Class ConfigContaEmail
     Private Sub testarButton_Click(sender As System.Object, e As System.EventArgs) Handles testarButton.Click
         Try
             EnviarEmail()
-            ' This shows whenever EnviarEmail returns without throwing, including when sending was
-            ' skipped.
-            MessageBox.Show("E-mail de teste enviado com sucesso. Favor verificar o recebimento deste e-mail na Caixa de Entrada da respectiva conta de e-mail.", RalvatraInfo.Sistema, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ' This shows only when EnviarEmail actually sent the message; a skipped send leaves the
+            ' account marked not validated.
+            If infoconfigcontaemail.contaemailvalidado Then
+                MessageBox.Show("E-mail de teste enviado com sucesso. Favor verificar o recebimento deste e-mail na Caixa de Entrada da respectiva conta de e-mail.", RalvatraInfo.Sistema, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, RalvatraInfo.Sistema, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
