@@ -42,6 +42,8 @@ Public Class ConfigServer
 
     Catch ex As Exception
       MessageBox.Show(ex.Message, RalvatraInfo.Sistema, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    Finally
+      obj.Close()
     End Try
 
   End Sub
