@@ -102,7 +102,7 @@ Public Class ConsultaDanfePortal
 
                         xmlTemp.LoadXml(nfeDataGridView.Rows(e.RowIndex).Cells("nfe_retorno_xml").Value)
 
-                        xmlDadosXML.LoadXml("<?xml version=" + """1.0""" + " encoding=""UTF-8""?>" + "<procEventoNfe xmlns=" + """http: //www.portalfiscal.inf.br/nfe""" + " versao=""1.00"">" + xmlTemp.DocumentElement.OuterXml + "</procEventoNfe>")
+                        xmlDadosXML.LoadXml("<?xml version=" + """1.0""" + " encoding=""UTF-8""?>" + "<procEventoNfe xmlns=" + """http://www.portalfiscal.inf.br/nfe""" + " versao=""1.00"">" + xmlTemp.DocumentElement.OuterXml + "</procEventoNfe>")
                     Else
                         xmlDadosXML.LoadXml(nfeDataGridView.Rows(e.RowIndex).Cells("nfe_retorno_xml").Value)
                     End If
