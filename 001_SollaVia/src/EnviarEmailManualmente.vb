@@ -21,13 +21,14 @@ Public Class EnviarEmailManualmente
         Me.paraTextBox.Text = Me.infoEmailDanfe.para_destinatario
         Me.tituloTextBox.Text = Me.infoEmailDanfe.titulo
         Me.mensagemRichEditControl.HtmlText = Me.infoEmailDanfe.mensagem_destinatario
+        Me.infoEmailDanfe.abortarenvioemail = True
 
     End Sub
 
     Private Sub voltarButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles voltarButton.Click
 
         ' Esc also lands here through CancelButton; closing from the title bar skips this and
-        ' leaves the flag as it was.
+        ' keeps the flag as set at Load.
         Me.infoEmailDanfe.abortarenvioemail = True
         Me.Close()
 
@@ -39,6 +40,7 @@ Public Class EnviarEmailManualmente
         Me.infoEmailDanfe.para_destinatario = Me.paraTextBox.Text
         Me.infoEmailDanfe.titulo = Me.tituloTextBox.Text
         Me.infoEmailDanfe.mensagem_destinatario = Me.mensagemRichEditControl.HtmlText
+        Me.infoEmailDanfe.abortarenvioemail = False
 
         ' Close with no DialogResult makes ShowDialog return Cancel here too, so callers tell send
         ' from abort only by abortarenvioemail.
