@@ -1,5 +1,6 @@
 Imports SollaVia.Modelos
 Imports System.IO
+Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Modal dialog that lists the XML log files of one invoice series. CarregaForm must set the fields
@@ -9,6 +10,10 @@ Public Class MonitorLog
     Private monitoramento As New MonitoramentoInfo
     Private diretorio As New ConfigDiretorioInfo
     Private strDiretorioSerieNota As String = String.Empty
+
+    <DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+    End Function
 
     Sub New()
         ' This call is required by the designer.
@@ -51,12 +56,12 @@ Public Class MonitorLog
                     ElseIf monitoramento.tipolog = "-ret" Then
                         ' These three name prefixes must match the ones in ConfiguraDataGridView
                         ' that hide the second column.
-                        If monitoramento.arquivo.Substring(0, 5) = "inut-" Then
+                        If monitoramento.arquivo.StartsWith("inut-", StringComparison.Ordinal) Then
                             Me.Text = "Retorno da Inutilização da NFe - "
-                        ElseIf monitoramento.arquivo.Substring(0, 13).ToLower = "desacordocte_" Then
+                        ElseIf monitoramento.arquivo.ToLower.StartsWith("desacordocte_", StringComparison.Ordinal) Then
                             Me.Text = "Retorno do Desacordo de CT-e - "
 
-                        ElseIf monitoramento.arquivo.Substring(0, 22).ToLower = "comprovanteentregacte_" Then
+                        ElseIf monitoramento.arquivo.ToLower.StartsWith("comprovanteentregacte_", StringComparison.Ordinal) Then
                             Me.Text = "Retorno do Comprovante de Entrega de CT-e - "
                         Else
                             Me.Text = "Manifestação de Destinatário - "
@@ -82,7 +87,10 @@ Public Class MonitorLog
             End If
 
             'set the new title bar icon
-            Me.Icon = Icon.FromHandle(icone.GetHicon())
+            Dim hIcone As IntPtr = icone.GetHicon()
+            Me.Icon = CType(Icon.FromHandle(hIcone).Clone(), Icon)
+            ' user32 exists only on Windows; Mono has no DestroyIcon.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcone)
 
             ' The series subfolder is joined to the base folder with the path separator. If the folder
             ' does not exist, no file is read and the grid stays empty.
@@ -286,7 +294,7 @@ Public Class MonitorLog
             If monitoramento.tipolog = "-ret" Then
                 ' These are the same prefixes that select the title in Load. For these files the
                 ' second column is hidden but still exists, so rows keep four values.
-                If monitoramento.arquivo.Substring(0, 5) = "inut-" Or monitoramento.arquivo.Substring(0, 13).ToLower = "desacordocte_" Or monitoramento.arquivo.Substring(0, 22).ToLower = "comprovanteentregacte_" Then
+                If monitoramento.arquivo.StartsWith("inut-", StringComparison.Ordinal) OrElse monitoramento.arquivo.ToLower.StartsWith("desacordocte_", StringComparison.Ordinal) OrElse monitoramento.arquivo.ToLower.StartsWith("comprovanteentregacte_", StringComparison.Ordinal) Then
                     Me.validacaoDataGridView.Columns(1).Visible = False
                 Else
                     Me.validacaoDataGridView.Columns(1).Name = "NSU"
