@@ -24,7 +24,7 @@ Partial Public Class MonitorNfe
 
             Try
 
-                Dim streamArquivo As StreamReader = New StreamReader(arquivo)
+                Using streamArquivo As StreamReader = New StreamReader(arquivo)
 
                 Dim strLinha As String() = Split(streamArquivo.ReadLine, "|")
 
@@ -58,6 +58,7 @@ Partial Public Class MonitorNfe
                 End If
 
                 streamArquivo.Close()
+                End Using
 
 
                 ' The source is deleted whether or not its first column was "NOTA FISCAL", so any
@@ -94,7 +95,7 @@ Partial Public Class MonitorNfe
                     ' characters come through unchanged.
                     Dim codificacao As Encoding = Encoding.GetEncoding("ISO-8859-1")
 
-                    Dim streamArquivo As StreamReader = New StreamReader(arquivoTXT, codificacao)
+                    Using streamArquivo As StreamReader = New StreamReader(arquivoTXT, codificacao)
 
                     Dim arquivoTexto As String = String.Empty
 
@@ -143,6 +144,7 @@ Partial Public Class MonitorNfe
                     Next
 
                     streamArquivo.Close()
+                    End Using
 
                     ' The source is deleted only after every part has been written and logged. On
                     ' an error it stays in envio.
