@@ -423,8 +423,10 @@ Partial Public Class MonitorNfe
     ''' </summary>
     Private Sub StatusNotificacao()
 
-        msgNotifyIcon.Text = "Cliente: [" + RalvatraInfo.nome + "]" +
+        Dim textoNotificacao As String = "Cliente: [" + RalvatraInfo.nome + "]" +
             ControlChars.NewLine + "Serviço: [" + verificacaoTimer.Tag + "]"
+        If textoNotificacao.Length > 63 Then textoNotificacao = textoNotificacao.Substring(0, 63)
+        msgNotifyIcon.Text = textoNotificacao
 
     End Sub
 
