@@ -409,8 +409,8 @@ Partial Public Class MonitorNfe
                                    "Rejeição no cancelamento da Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] cancelada pela a Receita Federal do Brasil", _
                                    enuNotificacaoSistema.Aviso)
                 logInfo.Hora = DateTime.Now.ToLongTimeString
-                logInfo.Descricao = "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] cancelada pela a Receita Federal do Brasil"
-                logBLL.Sucesso(logInfo)
+                logInfo.Descricao = "Rejeição no cancelamento da Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] pela a Receita Federal do Brasil"
+                logBLL.Erro(logInfo)
                 logInfo.ID = 1108
                 logInfo.Descricao = "Rejeição do Cancelamento no Ambiente Estadual"
                 logBLL.BancoDados(logInfo)
@@ -558,7 +558,7 @@ Partial Public Class MonitorNfe
                                    enuNotificacaoSistema.Aviso)
                 logInfo.Hora = DateTime.Now.ToLongTimeString
                 logInfo.Descricao = "Rejeição da inutilização da Nota Fiscal [" & pintNotaInicial.ToString & " até " & pintNotaFinal.ToString & "] - Série [" & pintSerie.ToString & "] pela Receita Federal do Brasil"
-                logBLL.Sucesso(logInfo)
+                logBLL.Erro(logInfo)
                 logInfo.ID = 1108
                 logInfo.Descricao = "Rejeição de Inutilização da NFe no Ambiente Estadual"
                 logBLL.BancoDados(logInfo)
