@@ -299,19 +299,19 @@ Partial Public Class MonitorNfe
 
                     NotificacaoSistema(1000, "Solicitação de Envio do Evento Manifestação do Destinatário [" & pstrArq & "] com erro de validação", enuNotificacaoSistema.Aviso)
 
-                    ' Unlike the query and download, a schema failure here does not stop the send.
-                    ' The event is still transmitted, and the exception is raised only afterwards.
+                    ' As with the query and download, a schema failure here stops the send.
                     blnValidacaoFalha = True
+
+                    Throw New Exception("Solicitação de Envio do Evento Manifestação do Destinatário [" & pstrArq & "] com erro de validação")
                 End If
 
-                ' Whatever status this returns is discarded when validation failed, because the
-                ' throw below comes before any status handling.
+                ' This is reached only when validation passed, because the throw above stops a
+                ' failed event before the send.
                 strStatusEnvio = objWebServiceBLL.RecepcaoEventoNFeManifestacaoDestinatarioXMLWebService(pdiretorio, pstrDiretorio, pstrArq, pstrtpAmb, pstrWebService, pintIdManifestacaoDestinatario, pstrModeloNF, pblnJaManifestada)
 
                 'Foi um erro na validação do Schema
                 If blnValidacaoFalha Then
-                    ' The Catch swallows this because the flag is set. Nothing of the transmitted
-                    ' event's result is logged or notified.
+                    ' The Catch swallows this because the flag is set.
                     Throw New Exception("Solicitação de Envio do Evento Manifestação do Destinatário [" & pstrArq & "] com erro de validação")
                 End If
 
