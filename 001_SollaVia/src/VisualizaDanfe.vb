@@ -114,7 +114,7 @@ Public Class VisualizaDanfe
             SplashScreenManager.CloseForm()
             ConsultaDanfePortal.CarregaForm(ds)
         Catch ex As Exception
-            SplashScreenManager.CloseForm()
+            If (Application.OpenForms().OfType(Of aguardeWaitForm)().Count > 0) Then SplashScreenManager.CloseForm()
             MessageBox.Show(ex.Message, Sistema, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
