@@ -105,11 +105,12 @@ Partial Public Class NotaFiscalTxtBLL
                 plstItensNF(plstItensNF.Count - 1).N10_pICMSST = Convert.ToDecimal(aLinha(15).ToString.Replace(".", ","))
                 plstItensNF(plstItensNF.Count - 1).N10_vICMSST = Convert.ToDecimal(aLinha(16).ToString.Replace(".", ","))
             End If
-            ' These three fields are read outside the length checks above, so the line still needs
-            ' at least 20 fields whichever block applied.
-            plstItensNF(plstItensNF.Count - 1).N10_vBCFCPST = Convert.ToDecimal(aLinha(17).ToString.Replace(".", ","))
-            plstItensNF(plstItensNF.Count - 1).N10_pFCPST = Convert.ToDecimal(aLinha(18).ToString.Replace(".", ","))
-            plstItensNF(plstItensNF.Count - 1).N10_vFCPST = Convert.ToDecimal(aLinha(19).ToString.Replace(".", ","))
+            ' These three fields are read only when the line carries at least 20 fields.
+            If aLinha.Length > 19 Then
+                plstItensNF(plstItensNF.Count - 1).N10_vBCFCPST = Convert.ToDecimal(aLinha(17).ToString.Replace(".", ","))
+                plstItensNF(plstItensNF.Count - 1).N10_pFCPST = Convert.ToDecimal(aLinha(18).ToString.Replace(".", ","))
+                plstItensNF(plstItensNF.Count - 1).N10_vFCPST = Convert.ToDecimal(aLinha(19).ToString.Replace(".", ","))
+            End If
 
             If aLinha.Length > 20 Then
                 If aLinha(20) <> String.Empty Then
