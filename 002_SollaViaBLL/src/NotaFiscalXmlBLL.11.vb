@@ -366,7 +366,7 @@ Partial Public Class NotaFiscalXmlBLL
 
         ' This matches every gIBS in the document, not only those under IBSCBSTot.
         For Each gIBS As XmlElement In xdoc.SelectNodes($"//{prefix}gIBS", nsm)
-            ReorderChildren(gIBS, New String() {"vIBS", "vCredPres", "vCredPresCondSus", "gIBSUF", "gIBSMun"}, ns)
+            ReorderChildren(gIBS, New String() {"gIBSUF", "gIBSMun", "vIBS", "vCredPres", "vCredPresCondSus"}, ns)
         Next
     End Sub
 End Class
