@@ -51,7 +51,7 @@ Partial Public Class NotaFiscalXmlBLL
     Private Sub Gera_cNF(ByVal pdsNFe As DataSet, ByVal pstrLote As String)
 
         If pdsNFe.Tables("ide").Rows(0)("cNF") = "0" Then
-            pdsNFe.Tables("ide").Rows(0)("cNF") = Convert.ToString("000000000" + pstrLote).Substring(pstrLote.ToString().Length, 8)
+            pdsNFe.Tables("ide").Rows(0)("cNF") = Convert.ToString("00000000" + pstrLote).Substring(pstrLote.ToString().Length, 8)
         End If
 
     End Sub
