@@ -458,9 +458,10 @@ Partial Public Class NotaFiscalXmlBLL
             drDEST("xNome") = pNotaFiscal.E_xNome
             drDEST("IE") = pNotaFiscal.E_IE
             drDEST("indIEDest") = pNotaFiscal.E_indIEDest
-            ' IM is always written for the recipient, even when empty, unlike the issuer's IM,
-            ' which is written only when it has a value.
-            drDEST("IM") = pNotaFiscal.E_IM
+            ' IM is written for the recipient only when it has a value, like the issuer's IM.
+            If pNotaFiscal.E_IM <> String.Empty Then
+                drDEST("IM") = pNotaFiscal.E_IM
+            End If
             If pNotaFiscal.E_ISUF <> String.Empty Then
                 drDEST("ISUF") = pNotaFiscal.E_ISUF
             End If
