@@ -224,7 +224,7 @@ Partial Public Class NotaFiscalXmlBLL
             ' 3 gets IPI_Id 1003.
             drNFeIPI("IPI_Id") = piItem + 1000
             ' Links the IPI row to the impostoDevol row written above for the same item.
-            drNFeIPI("impostoDevol_Id") = piItem
+            drNFeIPI("impostoDevol_Id") = CInt(drNFe("impostoDevol_Id"))
             drNFeIPI("vIPIDevol") = pNotaFiscal.ItensNF(piItem).UA03_vIPIDevol.ToString(System.Globalization.CultureInfo.InvariantCulture)
             pdsNFe.Tables("IPI").Rows.Add(drNFeIPI)
         Catch ex As Exception
