@@ -111,8 +111,8 @@ Partial Public Class NotaFiscalXmlBLL
             Dim drIBS As DataRow = Nothing
             ' gIBS is written only when these three amounts sum above zero, and values can cancel:
             ' 5 + (-5) + 0 skips the group. The W37 and W42 amounts do not count toward this test.
-            ' When the sum is not positive, the state and municipal details are dropped even if
-            ' they hold values.
+            ' When the sum is not positive, the state and municipal details still get a zeroed
+            ' gIBS parent if their own amounts sum above zero.
             If (pNotaFiscal.W36_vIBS + pNotaFiscal.W36_vCredPres + pNotaFiscal.W36_vCredPresCondSus) > 0 Then
 
                 ' 4. Configurar gIBS (detalhamento por esfera)
@@ -130,7 +130,7 @@ Partial Public Class NotaFiscalXmlBLL
                 bFoiAdicionadoIBS = True
             End If
 
-            If bFoiAdicionadoIBS Then
+            If bFoiAdicionadoIBS OrElse (pNotaFiscal.W37_vDif + pNotaFiscal.W37_vDevTrib + pNotaFiscal.W37_vIBSUF + pNotaFiscal.W42_vDif + pNotaFiscal.W42_vDevTrib + pNotaFiscal.W42_vIBSMun) > 0 Then
 
                 ' 5. Configurar gIBSUF_Tot (Detalhamento Estadual)
                 If drIBS Is Nothing Then
@@ -138,6 +138,7 @@ Partial Public Class NotaFiscalXmlBLL
                     Dim dtGIBS As DataTable = pdsNFe.Tables("gIBS_Tot")
                     drIBS = dtGIBS.NewRow()
                     drIBS("IBSCBSTot_Id") = idTot
+                    drIBS("gIBS_Id") = 0
                     drIBS("vIBS") = "0.00"
                     drIBS("vCredPres") = "0.00"
                     drIBS("vCredPresCondSus") = "0.00"
