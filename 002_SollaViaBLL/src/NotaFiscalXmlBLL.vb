@@ -246,17 +246,19 @@ Partial Public Class NotaFiscalXmlBLL
         ' Monta a tag para o(s) DI
         While (oSW.ToString.IndexOf("<DI>", intPos1) > -1)
             ' Obtém as posições iniciais e finais da localização do texto
-            strTag = oSW.ToString.Substring(CInt(oSW.ToString.IndexOf("<DI>", intPos1)), CInt(oSW.ToString.IndexOf("</DI>", intPos2) - _
-            oSW.ToString.IndexOf("<DI>", intPos1) + 5))
+            intPos2 = CInt(oSW.ToString.IndexOf("<DI>", intPos1))
+            strTag = oSW.ToString.Substring(intPos2, CInt(oSW.ToString.IndexOf("</DI>", intPos2) - intPos2 + 5))
+
+            ' 5 and 9 are the lengths of "</DI>" and "</indTot>". Each <DI> block is
+            ' reinserted after the last </indTot> before it, following any block already
+            ' moved there, so the declarations of an item keep their order.
+            intPos1 = Math.Max(CInt(oSW.ToString.LastIndexOf("</indTot>", intPos2) + 9), intPos1)
 
             ' Remove e insere posterior a </indTot> o novo registro
-            oSW.GetStringBuilder().Remove(oSW.ToString.IndexOf("<DI>", intPos1), strTag.Length)
-            ' 5 and 9 are the lengths of "</DI>" and "</indTot>". Each <DI> block is
-            ' reinserted directly after the first </indTot> found from intPos1.
-            oSW.GetStringBuilder().Insert(oSW.ToString.IndexOf("</indTot>", intPos1) + 9, strTag)
+            oSW.GetStringBuilder().Remove(intPos2, strTag.Length)
+            oSW.GetStringBuilder().Insert(intPos1, strTag)
 
-            intPos1 = CInt(oSW.ToString.IndexOf("<DI>", intPos1) + 1)
-            intPos2 = CInt(oSW.ToString.IndexOf("</DI>", intPos2) + 1)
+            intPos1 = intPos1 + strTag.Length
         End While
 
         strTag = ""
@@ -276,7 +278,7 @@ Partial Public Class NotaFiscalXmlBLL
 
         strTag = ""
         ' Monta a tag para a <retirada>
-        While (oSW.ToString.IndexOf("</retirada><entrega>") > -1)
+        While (oSW.ToString.IndexOf("</retirada><entrega>") > -1) AndAlso (oSW.ToString.IndexOf("</dest><retirada>") = -1)
             ' Obtém as posições iniciais e finais da localização do texto
             strTag = oSW.ToString.Substring(CInt(oSW.ToString.IndexOf("<retirada>")), CInt(oSW.ToString.IndexOf("</retirada>") - _
             oSW.ToString.IndexOf("<retirada>") + 11))
