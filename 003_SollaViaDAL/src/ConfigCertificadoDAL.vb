@@ -129,7 +129,9 @@ Public Class ConfigCertificadoDAL
             ' OpenExistingOnly throws if the user's "MY" store does not exist instead of creating
             ' it.
             objX509store.Open(OpenFlags.OpenExistingOnly)  'Abre o reposítorio
-            objX509Collection = objX509store.Certificates 'Adiciona os certificados encontrados na coleção
+            ' A copy, because Mono empties the store's own collection when the store is closed.
+            objX509Collection = New X509Certificate2Collection(objX509store.Certificates) 'Adiciona os certificados encontrados na coleção
+            objX509store.Close()
 
             'DataVigencia
             Dim colValidos As X509Certificate2Collection
