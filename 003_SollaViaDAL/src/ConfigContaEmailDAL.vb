@@ -153,8 +153,8 @@ Public Class ConfigContaEmailDAL
             TripleDES.Key = MD5Hash(key)
             TripleDES.Mode = System.Security.Cryptography.CipherMode.ECB
 
-            ' Converte o texto em array de bytes (ASCII)
-            bytesTexto = System.Text.Encoding.ASCII.GetBytes(pstrTexto)
+            ' Converte o texto em array de bytes (UTF-8)
+            bytesTexto = System.Text.Encoding.UTF8.GetBytes(pstrTexto)
 
             ' Encripta
             encryptor = TripleDES.CreateEncryptor
@@ -191,7 +191,7 @@ Public Class ConfigContaEmailDAL
 
             ' Decripta
             decryptor = TripleDES.CreateDecryptor
-            strRetorno = System.Text.Encoding.ASCII.GetString(decryptor.TransformFinalBlock(bytesTexto, 0, bytesTexto.Length))
+            strRetorno = System.Text.Encoding.UTF8.GetString(decryptor.TransformFinalBlock(bytesTexto, 0, bytesTexto.Length))
 
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -214,7 +214,7 @@ Public Class ConfigContaEmailDAL
         If SmtpClientTmp.Host.ToLower.IndexOf("office365", 0) > 0 Then
             Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Else
-            Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls
+            Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12 Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls
         End If
 
         SmtpClientTmp.Credentials = New Net.NetworkCredential(pemaildanfe.email, pemaildanfe.senha)
@@ -231,6 +231,7 @@ Public Class ConfigContaEmailDAL
             ' No Mono o Dispose da mensagem não fecha os anexos; sem isto o XML anexado fica preso.
             pMailMessage.Attachments.Dispose()
             pMailMessage.Dispose()
+            SmtpClientTmp.Dispose()
 
         End Try
     End Sub
@@ -540,7 +541,7 @@ Public Class ConfigContaEmailDAL
                         End If
                     End If
 
-                    tipocorrecao = dr("tipo")
+                    If dr("tipo") <> 0 Then tipocorrecao = dr("tipo")
 
                 End While
 
@@ -800,7 +801,9 @@ Public Class ConfigContaEmailDAL
                 mensagem = pemaildanfe.mensagem_destinatario
 
             ElseIf penuTipoEnvioEmail = enuTipoEnvioEmail.Transportadora Then
-                Email.To.Add(New MailAddress(pemaildanfe.para_transportadora))
+                For Each emailtransp As String In Split(Trim(pemaildanfe.para_transportadora), ";")
+                    If Not String.IsNullOrEmpty(emailtransp) Then Email.To.Add(New MailAddress(emailtransp))
+                Next
                 mensagem = pemaildanfe.mensagem_transportadora
 
             End If
