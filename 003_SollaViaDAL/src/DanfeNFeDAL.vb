@@ -107,8 +107,8 @@ Public Class DanfeNFeDAL
                                                CType(RetornaConteudoXML(enuDANFENFe.infProt_dhRecbto, dsDadosDanfe), Date))
 
 
-            ' The det rows decide how many items are printed. Row i of prod, ICMS, IPI, imposto,
-            ' rastro and med is read as belonging to det row i.
+            ' The det rows decide how many items are printed. Row i of prod, ICMS and imposto is
+            ' read as belonging to det row i; IPI, rastro and med are found through those rows.
             If Not dsDadosDanfe.Tables("det") Is Nothing Then
                 For i As Integer = 0 To dsDadosDanfe.Tables("det").Rows.Count - 1
                     objDanfeItensNFeInfo = New DanfeItensNFe(CType(RetornaConteudoXML(enuDANFENFe.prod_cProd, dsDadosDanfe, i), String),
@@ -283,10 +283,9 @@ Public Class DanfeNFeDAL
                         objConteudoCampo = pdsDataSet.Tables("ide").Rows(0).Item("hSaiEnt")
                     ElseIf Not pdsDataSet.Tables("ide").Columns("dhSaiEnt") Is Nothing Then
                         ' When there is no separate hSaiEnt, the time is taken from dhSaiEnt.
-                        ' Convert.ToDateTime moves a value with a UTC offset to the machine's
-                        ' local time before formatting, so "14:30:00" in another zone may print as
-                        ' a different hour.
-                        objConteudoCampo = Convert.ToDateTime(pdsDataSet.Tables("ide").Rows(0).Item("dhSaiEnt"), ciFormatacao).ToString("HH:mm:ss")
+                        ' DateTimeOffset.Parse keeps the value's own UTC offset, so the time
+                        ' printed is the one written in the document.
+                        objConteudoCampo = DateTimeOffset.Parse(pdsDataSet.Tables("ide").Rows(0).Item("dhSaiEnt").ToString, ciFormatacao).ToString("HH:mm:ss")
                     End If
                 End If
             ElseIf penuCampo = enuDANFENFe.ide_tpNF Then
@@ -766,31 +765,39 @@ Public Class DanfeNFeDAL
                     End If
                 End If
 
-                ' Batch data is read from row pintItem of rastro without checking its columns, so
-                ' nLote, dFab and dVal must exist whenever the table does.
+                ' Batch data is read from the rastro row linked to this item's prod row without
+                ' checking its columns, so nLote, dFab and dVal must exist whenever the table does.
                 If Not pdsDataSet.Tables("rastro") Is Nothing Then
                     Dim strInfoLoteRemedio As String = String.Empty
 
-                    If Not String.IsNullOrEmpty(pdsDataSet.Tables("rastro").Rows(pintItem).Item("nLote").ToString) Then
-                        strInfoLoteRemedio = "Lote: " + pdsDataSet.Tables("rastro").Rows(pintItem).Item("nLote").ToString
-                    End If
+                    For Each drRastro As DataRow In pdsDataSet.Tables("rastro").Select("prod_Id = " + pdsDataSet.Tables("prod").Rows(pintItem).Item("prod_Id").ToString)
+                        If Not String.IsNullOrEmpty(drRastro.Item("nLote").ToString) Then
+                            strInfoLoteRemedio = "Lote: " + drRastro.Item("nLote").ToString
+                        End If
 
-                    If Not String.IsNullOrEmpty(pdsDataSet.Tables("rastro").Rows(pintItem).Item("dFab").ToString) Then
-                        ' Taking 7 characters from position 3 of "dd/MM/yyyy" leaves "MM/yyyy", so
-                        ' only month and year of manufacture are printed.
-                        strInfoLoteRemedio += " Fab: " + String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(pdsDataSet.Tables("rastro").Rows(pintItem).Item("dFab"))).Substring(3, 7)
-                    End If
+                        If Not String.IsNullOrEmpty(drRastro.Item("dFab").ToString) Then
+                            ' Taking 7 characters from position 3 of "dd/MM/yyyy" leaves "MM/yyyy", so
+                            ' only month and year of manufacture are printed.
+                            strInfoLoteRemedio += " Fab: " + String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(drRastro.Item("dFab"))).Substring(3, 7)
+                        End If
 
-                    If Not String.IsNullOrEmpty(pdsDataSet.Tables("rastro").Rows(pintItem).Item("dVal").ToString) Then
-                        strInfoLoteRemedio += " Val: " + String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(pdsDataSet.Tables("rastro").Rows(pintItem).Item("dVal"))).Substring(3, 7)
-                    End If
+                        If Not String.IsNullOrEmpty(drRastro.Item("dVal").ToString) Then
+                            strInfoLoteRemedio += " Val: " + String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(drRastro.Item("dVal"))).Substring(3, 7)
+                        End If
+
+                        Exit For
+                    Next
 
                     If Not pdsDataSet.Tables("med") Is Nothing Then
-                        ' The maximum consumer price is read from row pintItem of med, so med rows
-                        ' must be in step with the items.
-                        If Not String.IsNullOrEmpty(pdsDataSet.Tables("med").Rows(pintItem).Item("vPMC").ToString) Then
-                            strInfoLoteRemedio += " PMC: " + Convert.ToDecimal(pdsDataSet.Tables("med").Rows(pintItem).Item("vPMC").ToString.Replace(".", ",")).ToString("N")
-                        End If
+                        ' The maximum consumer price is read from the med row linked to this
+                        ' item's prod row.
+                        For Each drMed As DataRow In pdsDataSet.Tables("med").Select("prod_Id = " + pdsDataSet.Tables("prod").Rows(pintItem).Item("prod_Id").ToString)
+                            If Not String.IsNullOrEmpty(drMed.Item("vPMC").ToString) Then
+                                strInfoLoteRemedio += " PMC: " + Convert.ToDecimal(drMed.Item("vPMC").ToString.Replace(".", ",")).ToString("N")
+                            End If
+
+                            Exit For
+                        Next
                     End If
 
                     ' Batch text is appended only when at least one of lot, dates or price was
@@ -945,7 +952,9 @@ Public Class DanfeNFeDAL
                                     icmsImposto = pdsDataSet.Tables(strIcms(i, 0)).Select("ICMS_Id = " + pdsDataSet.Tables("ICMS").Rows(pintItem).Item("ICMS_Id").ToString)
 
                                     For Each dr As DataRow In icmsImposto
-                                        objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        If Not IsDBNull(dr(strIcms(i, 1))) Then
+                                            objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        End If
 
                                         Exit For
                                     Next
@@ -987,7 +996,9 @@ Public Class DanfeNFeDAL
                                     icmsImposto = pdsDataSet.Tables(strIcms(i, 0)).Select("ICMS_Id = " + pdsDataSet.Tables("ICMS").Rows(pintItem).Item("ICMS_Id").ToString)
 
                                     For Each dr As DataRow In icmsImposto
-                                        objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        If Not IsDBNull(dr(strIcms(i, 1))) Then
+                                            objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        End If
 
                                         Exit For
                                     Next
@@ -1013,15 +1024,15 @@ Public Class DanfeNFeDAL
                             If Not pdsDataSet.Tables(strIpi(i, 0)).Columns(strIpi(i, 1)) Is Nothing Then
                                 Dim ipi_Info() As DataRow
 
-                                ' Rows(pintItem) of IPI is taken as this item's IPI group, so the
-                                ' IPI rows must be in step with det, one per item and in the same
-                                ' order.
-                                ipi_Info = pdsDataSet.Tables("IPI").Select("IPI_Id = " + pintItem.ToString)
+                                ' The IPI group is found through this item's imposto row, linked by
+                                ' the generated imposto_Id, so items without IPI do not shift the
+                                ' others.
+                                ipi_Info = pdsDataSet.Tables("IPI").Select("imposto_Id = " + pdsDataSet.Tables("imposto").Rows(pintItem).Item("imposto_Id").ToString)
 
                                 If ipi_Info.Length > 0 Then
                                     Dim ipiImposto() As DataRow
 
-                                    ipiImposto = pdsDataSet.Tables(strIpi(i, 0)).Select("IPI_Id = " + pdsDataSet.Tables("IPI").Rows(pintItem).Item("IPI_Id").ToString)
+                                    ipiImposto = pdsDataSet.Tables(strIpi(i, 0)).Select("IPI_Id = " + ipi_Info(0).Item("IPI_Id").ToString)
 
                                     For Each dr As DataRow In ipiImposto
                                         objConteudoCampo = Convert.ToDecimal(dr(strIpi(i, 1)).ToString.Replace(".", ","))
@@ -1064,7 +1075,9 @@ Public Class DanfeNFeDAL
                                     icmsImposto = pdsDataSet.Tables(strIcms(i, 0)).Select("ICMS_Id = " + pdsDataSet.Tables("ICMS").Rows(pintItem).Item("ICMS_Id").ToString)
 
                                     For Each dr As DataRow In icmsImposto
-                                        objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        If Not IsDBNull(dr(strIcms(i, 1))) Then
+                                            objConteudoCampo = Convert.ToDecimal(dr(strIcms(i, 1)).ToString.Replace(".", ","))
+                                        End If
 
                                         Exit For
                                     Next
@@ -1093,12 +1106,12 @@ Public Class DanfeNFeDAL
                             If Not pdsDataSet.Tables(strIpi(i, 0)).Columns(strIpi(i, 1)) Is Nothing Then
                                 Dim ipi_Info() As DataRow
 
-                                ipi_Info = pdsDataSet.Tables("IPI").Select("IPI_Id = " + pintItem.ToString)
+                                ipi_Info = pdsDataSet.Tables("IPI").Select("imposto_Id = " + pdsDataSet.Tables("imposto").Rows(pintItem).Item("imposto_Id").ToString)
 
                                 If ipi_Info.Length > 0 Then
                                     Dim ipiImposto() As DataRow
 
-                                    ipiImposto = pdsDataSet.Tables(strIpi(i, 0)).Select("IPI_Id = " + pdsDataSet.Tables("IPI").Rows(pintItem).Item("IPI_Id").ToString)
+                                    ipiImposto = pdsDataSet.Tables(strIpi(i, 0)).Select("IPI_Id = " + ipi_Info(0).Item("IPI_Id").ToString)
 
                                     For Each dr As DataRow In ipiImposto
                                         ' The column can exist in the inferred table while being
