@@ -39,7 +39,7 @@ Public Class DataBase
 
             Return cmdRalvatra
         Catch ex As MySqlException
-            Throw New Exception("Erro: " & ex.InnerException.Message & ". Número: " & ex.Number)
+            Throw New Exception("Erro: " & ex.Message & ". Número: " & ex.Number)
         End Try
     End Function
 
@@ -57,7 +57,7 @@ Public Class DataBase
             'Executa o comando e recupera o valor escalar do resultado
             Return pCmd.ExecuteScalar()
         Catch ex As MySqlException
-            Throw New Exception("Erro: " & ex.InnerException.Message & ". Número: " & ex.Number)
+            Throw New Exception("Erro: " & ex.Message & ". Número: " & ex.Number)
         Finally
             pCmd.Connection.Close()
         End Try
@@ -74,7 +74,7 @@ Public Class DataBase
             'Executa o comando
             pCmd.ExecuteNonQuery()
         Catch ex As MySqlException
-            Throw New Exception("Erro: " & ex.InnerException.Message & ". Número: " & ex.Number)
+            Throw New Exception("Erro: " & ex.Message & ". Número: " & ex.Number)
         Finally
             pCmd.Connection.Close()
         End Try
@@ -93,7 +93,8 @@ Public Class DataBase
             'Executa o comando e recupera um data_reader com o resultado
             Return pCmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As MySqlException
-            Throw New Exception("Erro: " & ex.InnerException.Message)
+            pCmd.Connection.Close()
+            Throw New Exception("Erro: " & ex.Message)
         End Try
     End Function
 
@@ -115,7 +116,7 @@ Public Class DataBase
 
             Return dstRetorno
         Catch ex As MySqlException
-            Throw New Exception("Erro: " & ex.InnerException.Message & ". Número: " & ex.Number)
+            Throw New Exception("Erro: " & ex.Message & ". Número: " & ex.Number)
         Finally
             pCmd.Connection.Close()
         End Try
