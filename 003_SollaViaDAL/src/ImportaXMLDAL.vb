@@ -340,8 +340,6 @@ Public Class ImportaXMLDAL
                         Try
                             dsXML.ReadXml(FileName.ToString)
                         Catch ex As Exception
-
-                        Finally
                             dsXML.ReadXml(FileName.ToString)
                         End Try
 
@@ -846,8 +844,8 @@ Public Class ImportaXMLDAL
                          " null," +
                          " 1)"
                 lstParametros.Add(CriaParametro("@data_emissao", pNFe.DataEmissao.ToString("yyyy-MM-dd")))
-                lstParametros.Add(CriaParametro("@cnpj", pNFe.CnpjCpfDestinatario.ToString))
-                lstParametros.Add(CriaParametro("@nome_cliente", pNFe.RazaoSocialDestinatario.ToString))
+                lstParametros.Add(CriaParametro("@cnpj", pNFe.CnpjCpfDestinatario))
+                lstParametros.Add(CriaParametro("@nome_cliente", pNFe.RazaoSocialDestinatario))
                 lstParametros.Add(CriaParametro("@chave_nfe", pNFe.ChaveNFe))
                 lstParametros.Add(CriaParametro("@xml", pNFe.ArquivoXml))
                 lstParametros.Add(CriaParametro("@protocolo", pNFe.Protocolo))
@@ -864,8 +862,8 @@ Public Class ImportaXMLDAL
                          " where id_perfil_cliente = " + RalvatraInfo.id_perfil_cliente.ToString() +
                          " and id_xml_receita = " + intIndice.ToString()
                 lstParametros.Add(CriaParametro("@data_emissao", pNFe.DataEmissao.ToString("yyyy-MM-dd")))
-                lstParametros.Add(CriaParametro("@cnpj", pNFe.CnpjCpfDestinatario.ToString))
-                lstParametros.Add(CriaParametro("@nome_cliente", pNFe.RazaoSocialDestinatario.ToString))
+                lstParametros.Add(CriaParametro("@cnpj", pNFe.CnpjCpfDestinatario))
+                lstParametros.Add(CriaParametro("@nome_cliente", pNFe.RazaoSocialDestinatario))
                 lstParametros.Add(CriaParametro("@xml", pNFe.ArquivoXml))
             End If
 
