@@ -198,6 +198,9 @@ Public Class LogNFeDAL : Implements ILogNFe
             If System.IO.File.Exists("monitoramento_nfe.xml") = True Then
                 ds.ReadXml("monitoramento_nfe.xml")
             End If
+            If ds.Tables("monitoramento") Is Nothing Then
+                Return
+            End If
             dtv = ds.Tables("monitoramento").DefaultView
             ' The row must match nota, serie and file name together.
             dtv.RowFilter = "nota = " & pmonitoramento.notafiscal.ToString & " and serie = " & pmonitoramento.serie.ToString & " and arquivotxt = '" & pmonitoramento.arquivo & "'"
@@ -215,6 +218,7 @@ Public Class LogNFeDAL : Implements ILogNFe
     ''' Rewrites monitoramento_nfe.xml with its rows sorted by datahora, newest first.
     ''' </summary>
     Private Sub ReorganizaLogNFe()
+        Dim movido As Boolean = False
         Try
             ' The current file moves to tmpmonitoramento_nfe.xml and any temp copy left from
             ' an earlier run is replaced. The rows are then rebuilt from that copy into a
@@ -225,6 +229,7 @@ Public Class LogNFeDAL : Implements ILogNFe
                 End If
                 File.Copy("monitoramento_nfe.xml", "tmpmonitoramento_nfe.xml", True)
                 File.Delete("monitoramento_nfe.xml")
+                movido = True
             End If
 
             Dim tab As String = "monitoramento"
@@ -307,6 +312,9 @@ Public Class LogNFeDAL : Implements ILogNFe
             ' write fails, the copy stays on disk with the rows.
             File.Delete("tmpmonitoramento_nfe.xml")
         Catch ex As Exception
+            If movido AndAlso File.Exists("tmpmonitoramento_nfe.xml") Then
+                File.Copy("tmpmonitoramento_nfe.xml", "monitoramento_nfe.xml", True)
+            End If
             Throw New Exception("Sub ReorganizaLogNFe - " & ex.Message)
         End Try
     End Sub
