@@ -921,11 +921,11 @@ Public Class RalvatraDAL : Implements ISollaVia
 
                     ' A stored datahoraenvio is used when present, otherwise the current time.
                     ' Both are split the same way, so both depend on the culture's
-                    ' day/month/year order. The daylight saving check always looks at the
-                    ' current time, even for a stored value.
+                    ' day/month/year order. The daylight saving check looks at the same
+                    ' time that is formatted.
                     If Not String.IsNullOrEmpty(Convert.ToString(objReader("datahoraenvio"))) Then
                         Dim strDataHoraAtual() As String = Split(Convert.ToString(objReader("datahoraenvio")).Replace("/", " "), " ", -1)
-                        If TimeZoneInfo.Local.IsDaylightSavingTime(DateTime.Now) = True Then
+                        If TimeZoneInfo.Local.IsDaylightSavingTime(CDate(objReader("datahoraenvio"))) = True Then
                             strFusoHorario = "-02:00"
                         End If
 
