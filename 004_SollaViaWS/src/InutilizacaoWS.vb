@@ -97,12 +97,13 @@ Public Class InutilizacaoWS
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
             ' Encoding.UTF8 writes a byte order mark at the start of the file.
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            ' No indentation is added, so the saved text has no whitespace between elements
-            ' beyond what the reply already holds.
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                ' No indentation is added, so the saved text has no whitespace between elements
+                ' beyond what the reply already holds.
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             ' The returned string is the same XML that was just written to disk.
             strRet = xmlRetInut.OuterXml
