@@ -68,11 +68,11 @@ Public Class ManifestacaoDestinatarioWS
                 System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
             Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
-            Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
+            Using XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
             ' No indentation is added; the file holds the reply without extra whitespace.
             XmlStreamRet.Formatting = System.Xml.Formatting.None
             xmlRet.Save(XmlStreamRet)
-            XmlStreamRet.Close()
+            End Using
 
             strRet = xmlRet.OuterXml
             Return strRet
