@@ -127,14 +127,15 @@ Public Class RecepcaoWS
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
             ' Opening the writer on a file name creates the file or truncates an existing one.
             ' Encoding.UTF8 writes a byte order mark.
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            ' No indentation is added, so the saved file keeps the reply's content without extra
-            ' whitespace.
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            ' The writer must be closed before returning, or the file may be incomplete and stay
-            ' locked.
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                ' No indentation is added, so the saved file keeps the reply's content without extra
+                ' whitespace.
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                ' The writer must be closed before returning, or the file may be incomplete and stay
+                ' locked.
+                xmlTw.Close()
+            End Using
 
             ' The caller only tests this string for being non-empty.
             xmlNFeReturn = docNFeReturn.OuterXml
@@ -174,10 +175,11 @@ Public Class RecepcaoWS
             ' Same naming rule as the NF-e helper. NFC-e and NF-e replies for the same key and
             ' folder share one file.
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -211,10 +213,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -248,10 +251,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -285,10 +289,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -327,10 +332,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -364,10 +370,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -401,10 +408,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -438,10 +446,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
@@ -475,10 +484,11 @@ Public Class RecepcaoWS
             End If
 
             strArquivoXml = diretorio.diretorio_comunicacao & Path.DirectorySeparatorChar & pstrDiretorioSerieNota & Path.DirectorySeparatorChar & pstrIdChaveNFe & "-env-lot-ret.xml"
-            Dim xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
-            xmlTw.Formatting = Formatting.None
-            docNFeReturn.Save(xmlTw)
-            xmlTw.Close()
+            Using xmlTw As XmlTextWriter = New XmlTextWriter(strArquivoXml, Encoding.UTF8)
+                xmlTw.Formatting = Formatting.None
+                docNFeReturn.Save(xmlTw)
+                xmlTw.Close()
+            End Using
 
             xmlNFeReturn = docNFeReturn.OuterXml
 
