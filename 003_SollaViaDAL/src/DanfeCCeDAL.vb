@@ -371,9 +371,9 @@ Public Class DanfeCCeDAL : Implements IDanfeCCe
 
                     ElseIf Not pdsDataSet.Tables("ide").Columns("dhSaiEnt") Is Nothing Then
                         ' When only dhSaiEnt exists, the time part is formatted as 24-hour
-                        ' HH:mm:ss. A value with a UTC offset is converted to this machine's local
-                        ' time first. For example, a parsed time of 14:05:09 becomes "14:05:09".
-                        objReturn = Convert.ToDateTime(pdsDataSet.Tables("ide").Rows(0)("dhSaiEnt"), cultureInfo).ToString("HH:mm:ss")
+                        ' HH:mm:ss. DateTimeOffset.Parse keeps the value's own UTC offset, so the
+                        ' time printed is the one written in the document.
+                        objReturn = DateTimeOffset.Parse(pdsDataSet.Tables("ide").Rows(0)("dhSaiEnt").ToString, cultureInfo).ToString("HH:mm:ss")
 
                     End If
                 End If
