@@ -270,7 +270,7 @@ Partial Public Class MonitorNfe
 
                     objLogSistemaInfo.Hora = DateTime.Now.ToLongTimeString
                     objLogSistemaInfo.Descricao = "Rejeição na Consulta NFe Destinatário [" & pstrArq & "] realizada pela Receita Federal do Brasil"
-                    objLogSistemaBLL.Sucesso(objLogSistemaInfo)
+                    objLogSistemaBLL.Erro(objLogSistemaInfo)
 
                     objLogSistemaInfo.ID = 1108
                     objLogSistemaInfo.Descricao = "Rejeição do Cancelamento no Ambiente Estadual"
@@ -356,7 +356,7 @@ Partial Public Class MonitorNfe
 
                     objLogSistemaInfo.Hora = DateTime.Now.ToLongTimeString
                     objLogSistemaInfo.Descricao = "Rejeição no Envio do Evento Manifestação do Destinatário [" & pstrArq & "] realizada pela Receita Federal do Brasil"
-                    objLogSistemaBLL.Sucesso(objLogSistemaInfo)
+                    objLogSistemaBLL.Erro(objLogSistemaInfo)
 
                     objLogSistemaInfo.ID = 1108
                     objLogSistemaInfo.Descricao = "Rejeição no Envio do Evento Manifestação do Destinatário"
@@ -431,7 +431,7 @@ Partial Public Class MonitorNfe
 
                     objLogSistemaInfo.Hora = DateTime.Now.ToLongTimeString
                     objLogSistemaInfo.Descricao = "Rejeição na Solicitação de Download [" & pstrArq & "] realizada pela Receita Federal do Brasil"
-                    objLogSistemaBLL.Sucesso(objLogSistemaInfo)
+                    objLogSistemaBLL.Erro(objLogSistemaInfo)
 
                     objLogSistemaInfo.ID = 1108
                     objLogSistemaInfo.Descricao = "Rejeição da Solicitação de Download"

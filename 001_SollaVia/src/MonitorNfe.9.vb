@@ -98,7 +98,7 @@ Partial Public Class MonitorNfe
 
                             _logInfo.Hora = Date.Now.ToLongTimeString
                             _logInfo.Descricao = "Rejeição na Consulta de Comprovante de Entrega CT-e [" & pstrArq & "] realizada pela Receita Federal do Brasil"
-                            _logBLL.Sucesso(_logInfo)
+                            _logBLL.Erro(_logInfo)
 
                             _logInfo.ID = 1108
                             _logInfo.Descricao = "Rejeição da Consulta de Comprovante de Entrega de CT-e"
@@ -162,7 +162,7 @@ Partial Public Class MonitorNfe
 
                         _logInfo.Hora = Date.Now.ToLongTimeString
                         _logInfo.Descricao = "Rejeição no Envio de Evento de Desacordo de CT-e [" & pstrArq & "] realizada pela Receita Federal do Brasil"
-                        _logBLL.Sucesso(_logInfo)
+                        _logBLL.Erro(_logInfo)
 
                         _logInfo.ID = 1108
                         _logInfo.Descricao = "Rejeição no Envio de Evento de Desacordo de CT-e"
