@@ -92,12 +92,13 @@ Public Class CancelamentoWS
             ' second event for the same key overwrites the earlier reply.
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            ' No indentation is added, so the file holds the reply as returned.
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            ' Close flushes the content and releases the file before the reply is returned.
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                ' No indentation is added, so the file holds the reply as returned.
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                ' Close flushes the content and releases the file before the reply is returned.
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -124,10 +125,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -154,10 +156,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -184,10 +187,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -215,10 +219,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -245,10 +250,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -274,10 +280,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -303,10 +310,11 @@ Public Class CancelamentoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-can-ret.xml"
 
-            Dim xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRcancelamento.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRcancelamento)
-            xmlWRcancelamento.Close()
+            Using xmlWRcancelamento As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRcancelamento.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRcancelamento)
+                xmlWRcancelamento.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS

@@ -71,11 +71,12 @@ Public Class CartaCorrecaoWS
             ' later correction for the same key overwrites this file.
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
-            Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRCartaCorrecao.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRCartaCorrecao)
-            ' Close flushes the content and releases the file before the reply is returned.
-            xmlWRCartaCorrecao.Close()
+            Using xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRCartaCorrecao.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRCartaCorrecao)
+                ' Close flushes the content and releases the file before the reply is returned.
+                xmlWRCartaCorrecao.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -101,10 +102,11 @@ Public Class CartaCorrecaoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
-            Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRCartaCorrecao.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRCartaCorrecao)
-            xmlWRCartaCorrecao.Close()
+            Using xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRCartaCorrecao.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRCartaCorrecao)
+                xmlWRCartaCorrecao.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -131,10 +133,11 @@ Public Class CartaCorrecaoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
-            Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRCartaCorrecao.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRCartaCorrecao)
-            xmlWRCartaCorrecao.Close()
+            Using xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRCartaCorrecao.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRCartaCorrecao)
+                xmlWRCartaCorrecao.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS
@@ -160,10 +163,11 @@ Public Class CartaCorrecaoWS
 
             Dim sArquivoLoteRetorno As String = diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar + pstrIdChaveNFe + "-car-ret.xml"
 
-            Dim xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
-            xmlWRCartaCorrecao.Formatting = Formatting.None
-            _XmlRetorno.Save(xmlWRCartaCorrecao)
-            xmlWRCartaCorrecao.Close()
+            Using xmlWRCartaCorrecao As New XmlTextWriter(sArquivoLoteRetorno, Encoding.UTF8)
+                xmlWRCartaCorrecao.Formatting = Formatting.None
+                _XmlRetorno.Save(xmlWRCartaCorrecao)
+                xmlWRCartaCorrecao.Close()
+            End Using
 
             strRetWS = _XmlRetorno.OuterXml
             Return strRetWS

@@ -72,10 +72,11 @@ Public Class ComprovanteEntregaCTeWS
             ' appears twice.
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -111,10 +112,11 @@ Public Class ComprovanteEntregaCTeWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno

@@ -106,11 +106,12 @@ Public Class ConsultaProtocoloWS
 
             ' Encoding.UTF8 writes a byte-order mark at the start of the file. With formatting
             ' off, no indentation or line breaks are added.
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            ' Closing flushes and releases the file before the reply is returned.
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                ' Closing flushes and releases the file before the reply is returned.
+                xmlTW.Close()
+            End Using
 
             ' The dispatcher only tests this string for being non-empty; the saved file is the
             ' lasting copy of the reply.
@@ -150,10 +151,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -190,10 +192,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -230,10 +233,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -272,10 +276,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -312,10 +317,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -352,10 +358,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -392,10 +399,11 @@ Public Class ConsultaProtocoloWS
 
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorioSerieNota & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-con-sit-nfe.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno

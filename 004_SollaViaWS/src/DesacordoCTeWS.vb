@@ -76,10 +76,11 @@ Public Class DesacordoCTeWS
             ' the same folder and file name, the later reply overwrites the earlier one.
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno
@@ -123,10 +124,11 @@ Public Class DesacordoCTeWS
             ' reply.
             Dim arquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
 
-            Dim xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
-            xmlTW.Formatting = Formatting.None
-            xmlDoc.Save(xmlTW)
-            xmlTW.Close()
+            Using xmlTW As New XmlTextWriter(arquivo, System.Text.Encoding.UTF8)
+                xmlTW.Formatting = Formatting.None
+                xmlDoc.Save(xmlTW)
+                xmlTW.Close()
+            End Using
 
             strRetorno = xmlDoc.OuterXml
             Return strRetorno

@@ -136,10 +136,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 
@@ -171,10 +172,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 
@@ -207,10 +209,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 
@@ -242,10 +245,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 
@@ -278,10 +282,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 
@@ -313,10 +318,11 @@ Public Class InutilizacaoWS
             End If
             Dim strarquivoEvento As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrIdChaveNFe & "-ret.xml"
 
-            Dim XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
-            XmlStreamRetInut.Formatting = System.Xml.Formatting.None
-            xmlRetInut.Save(XmlStreamRetInut)
-            XmlStreamRetInut.Close()
+            Using XmlStreamRetInut As New System.Xml.XmlTextWriter(strarquivoEvento, System.Text.Encoding.UTF8)
+                XmlStreamRetInut.Formatting = System.Xml.Formatting.None
+                xmlRetInut.Save(XmlStreamRetInut)
+                XmlStreamRetInut.Close()
+            End Using
 
             strRet = xmlRetInut.OuterXml
 

@@ -101,10 +101,11 @@ Public Class ManifestacaoDestinatarioWS
                 System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
             Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
-            Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
-            XmlStreamRet.Formatting = System.Xml.Formatting.None
-            xmlRet.Save(XmlStreamRet)
-            XmlStreamRet.Close()
+            Using XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
+                XmlStreamRet.Formatting = System.Xml.Formatting.None
+                xmlRet.Save(XmlStreamRet)
+                XmlStreamRet.Close()
+            End Using
 
             strRet = xmlRet.OuterXml
             Return strRet
@@ -167,10 +168,11 @@ Public Class ManifestacaoDestinatarioWS
                 System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
             Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
-            Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
-            XmlStreamRet.Formatting = System.Xml.Formatting.None
-            xmlRet.Save(XmlStreamRet)
-            XmlStreamRet.Close()
+            Using XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
+                XmlStreamRet.Formatting = System.Xml.Formatting.None
+                xmlRet.Save(XmlStreamRet)
+                XmlStreamRet.Close()
+            End Using
 
             strRet = xmlRet.OuterXml
             Return strRet
@@ -199,10 +201,11 @@ Public Class ManifestacaoDestinatarioWS
                 System.IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio)
             End If
             Dim strarquivo As String = diretorio.diretorio_comunicacao & System.IO.Path.DirectorySeparatorChar & pstrDiretorio & System.IO.Path.DirectorySeparatorChar & pstrArquivo & "-ret.xml"
-            Dim XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
-            XmlStreamRet.Formatting = System.Xml.Formatting.None
-            xmlRet.Save(XmlStreamRet)
-            XmlStreamRet.Close()
+            Using XmlStreamRet As New System.Xml.XmlTextWriter(strarquivo, System.Text.Encoding.UTF8)
+                XmlStreamRet.Formatting = System.Xml.Formatting.None
+                xmlRet.Save(XmlStreamRet)
+                XmlStreamRet.Close()
+            End Using
 
             strRet = xmlRet.OuterXml
             Return strRet

@@ -224,10 +224,11 @@ Public Class RetRecepcaoWS
             End If
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -262,10 +263,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -298,10 +300,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -335,10 +338,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -375,10 +379,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -412,10 +417,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -449,10 +455,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -485,10 +492,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
@@ -522,10 +530,11 @@ Public Class RetRecepcaoWS
 
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
 
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            writerxml.Formatting = Formatting.None
-            oRetDoc.Save(writerxml)
-            writerxml.Close()
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
+                writerxml.Formatting = Formatting.None
+                oRetDoc.Save(writerxml)
+                writerxml.Close()
+            End Using
 
             strRetorno = oRetDoc.OuterXml
 
