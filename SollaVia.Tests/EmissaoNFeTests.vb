@@ -86,6 +86,24 @@ Public Class EmissaoNFeTests
         Assert.Equal(0, Sql("select * from xml_receita where id_perfil_cliente = @id").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub NotaDeImportacaoLevaCadaDIAoSeuItem()
+        Dim intNumero As Integer = NovoNumero()
+        Dim strItemImportado As String = String.Join(vbCrLf, {"H|2||", "I|002|SEM GTIN|PRODUTO IMPORTADO|61091000|||5102|UN|1.0000|50.00|50.00|SEM GTIN|UN|1.0000|50.00|||||1|",
+            "I18|DI0001|2026-12-01|SANTOS|SP|2026-12-02|1||1|||EXP1|", "I25|1|1|FAB1|||", "I18|DI0002|2026-12-01|SANTOS|SP|2026-12-02|1||1|||EXP2|", "I25|1|1|FAB2|||",
+            "M|", "N|", "N02|0|00|3|50.00|18.00|9.00|0|0|", "O||||999|", "O08|53|", "Q|", "Q02|01|50.00|1.65|0.83|", "S|", "S02|01|50.00|7.60|3.80|"})
+        File.WriteAllText(Path.Combine(diretorio.diretorio_saida, "notas.txt"), Notas("61091000", {intNumero}).Replace("S02|01|100.00|7.60|7.60|", "S02|01|100.00|7.60|7.60|" & vbCrLf & strItemImportado), Text.Encoding.GetEncoding("ISO-8859-1"))
+
+        ExecutaJob("ProcessandoNFe")
+
+        Dim xmlNFe As New Xml.XmlDocument
+        xmlNFe.Load(Directory.GetFiles(diretorio.diretorio_xmlassinado, "*-nfe.xml", SearchOption.AllDirectories).Single())
+        Dim ns As New Xml.XmlNamespaceManager(xmlNFe.NameTable)
+        ns.AddNamespace("n", "http://www.portalfiscal.inf.br/nfe")
+        Assert.Equal({"1:", "2:DI0001,DI0002"}, xmlNFe.SelectNodes("//n:det", ns).Cast(Of Xml.XmlElement).Select(Function(d) d.GetAttribute("nItem") & ":" & String.Join(",", d.SelectNodes("n:prod/n:indTot/following-sibling::n:DI/n:nDI", ns).Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText))))
+        Assert.Equal("103", CStr(Sql("select nfe_envio_status from xml_receita where id_perfil_cliente = @id").Rows(0)(0)))
+    End Sub
+
     ' Um arquivo da saída como o ERP grava: cabeçalho NOTA FISCAL e uma nota (linhas A…Z) por número.
     Private Function Notas(pstrNcm As String, pintNumeros As Integer()) As String
         Dim strLinhas As String() = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dados", "nfe-emissao.txt"))
