@@ -66,6 +66,7 @@ Public Class CancelamentoInutilizacaoCCeTests
         Dim dtSobreposta As DataTable = Linha(intSobreposta)
         Assert.Equal(256, dtSobreposta.Rows(0)("nfe_retorno_status"))
         Assert.Equal(1, dtSobreposta.Rows(0)("suspensa"))
+        Assert.Contains(Directory.GetFiles("log_erro").Select(Function(f) File.ReadAllText(f)), Function(t) t.Contains("Rejeição da inutilização da Nota Fiscal [" & intInicio + 5 & " até "))
     End Sub
 
     <Fact>
