@@ -21,7 +21,7 @@ if ! mariadb-admin --no-defaults -S "$sock" ping >/dev/null 2>&1; then
   for i in $(seq 60); do mariadb-admin --no-defaults -S "$sock" ping >/dev/null 2>&1 && break; sleep 0.5; done
   mariadb-admin --no-defaults -S "$sock" ping >/dev/null || { tail -n 20 "$dir/erro.log"; exit 1; }
 fi
-sql < 003_SollaViaDAL/sql/ralvatra.sql
+sql < SollaVia.DAL/sql/ralvatra.sql
 # ralvatra has two passwords in the code (DB_PASSWORD_PLACEHOLDER, SENHA_BANCO); sollavia is the profile's usuario_db.
 for h in localhost 127.0.0.1; do
   sql -e "CREATE USER IF NOT EXISTS 'ralvatra'@'$h' IDENTIFIED VIA mysql_native_password USING PASSWORD('DB_PASSWORD_PLACEHOLDER')
