@@ -246,13 +246,13 @@ Partial Public Class NotaFiscalXmlBLL
         ' Monta a tag para o(s) DI
         While (oSW.ToString.IndexOf("<DI>", intPos1) > -1)
             ' Obtém as posições iniciais e finais da localização do texto
-            intPos2 = CInt(oSW.ToString.IndexOf("<DI>", intPos1))
-            strTag = oSW.ToString.Substring(intPos2, CInt(oSW.ToString.IndexOf("</DI>", intPos2) - intPos2 + 5))
+            intPos2 = oSW.ToString.IndexOf("<DI>", intPos1)
+            strTag = oSW.ToString.Substring(intPos2, oSW.ToString.IndexOf("</DI>", intPos2) - intPos2 + 5)
 
             ' 5 and 9 are the lengths of "</DI>" and "</indTot>". Each <DI> block is
             ' reinserted after the last </indTot> before it, following any block already
             ' moved there, so the declarations of an item keep their order.
-            intPos1 = Math.Max(CInt(oSW.ToString.LastIndexOf("</indTot>", intPos2) + 9), intPos1)
+            intPos1 = Math.Max(oSW.ToString.LastIndexOf("</indTot>", intPos2) + 9, intPos1)
 
             ' Remove e insere posterior a </indTot> o novo registro
             oSW.GetStringBuilder().Remove(intPos2, strTag.Length)

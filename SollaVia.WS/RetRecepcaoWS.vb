@@ -178,17 +178,15 @@ Public Class RetRecepcaoWS
             Dim arquivoNFe As String = String.Concat(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota + Path.DirectorySeparatorChar, pstrIdChaveNFe, "-pro-rec-ret.xml")
             ' The file is created or truncated only after the reply has been received and parsed.
             ' A failed call or unparsable reply therefore leaves any previous file untouched.
-            Dim writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
-            Try
+            Using writerxml As New XmlTextWriter(arquivoNFe, Encoding.UTF8)
                 ' No indentation or line breaks are added, so the saved file holds the same markup as
                 ' the returned string.
                 writerxml.Formatting = Formatting.None
                 oRetDoc.Save(writerxml)
-            Finally
                 ' The file is closed before the string is taken, so the reply is fully on disk by the
                 ' time the method returns.
                 writerxml.Close()
-            End Try
+            End Using
 
             ' RetRecepcao only tests this string for emptiness. The XML content is given back for
             ' other callers.

@@ -88,7 +88,7 @@ Public Class MonitorLog
 
             'set the new title bar icon
             Dim hIcone As IntPtr = icone.GetHicon()
-            Me.Icon = CType(Icon.FromHandle(hIcone).Clone(), Icon)
+            Me.Icon = Icon.FromHandle(hIcone).Clone()
             ' user32 exists only on Windows; Mono has no DestroyIcon.
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcone)
 
