@@ -400,8 +400,9 @@ Public Class TelasTests
                         f.Close()
                     End Sub)
                 Next
-                ClicaCelula(grade, "imagemstatus", linha("12"))
+                ' A linha escolhida antes de um clique noutra célula, que zera a seleção, é a que sai.
                 grade.Rows(linha("11")).Selected = True
+                ClicaCelula(grade, "imagemstatus", linha("12"))
                 mensagens = Dirigindo(Sub() GetType(DataGridView).GetMethod("OnKeyDown", Oculto).Invoke(grade, {New KeyEventArgs(Keys.Delete)}))
             End Using
         Finally

@@ -331,8 +331,12 @@ Partial Public Class MonitorNfe
 
     Private Sub monitoramentoDataGridView_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles monitoramentoDataGridView.UserDeletingRow
 
-        ' This depends on Monitoramento having been filled for this row by SelectionChanged.
-        ' Answering No cancels the removal, so the grid keeps the row.
+        ' Monitoramento is filled from the row being removed. Answering No cancels the removal,
+        ' so the grid keeps the row.
+        Monitoramento = New MonitoramentoInfo
+        Monitoramento.notafiscal = Convert.ToInt32(e.Row.Cells("nota").Value)
+        Monitoramento.serie = Convert.ToInt32(e.Row.Cells("serie").Value)
+        Monitoramento.arquivo = e.Row.Cells("arquivotxt").Value
         If MessageBox.Show("Deseja realmente excluir o monitoramento do Arquivo [" & Monitoramento.arquivo & "] / Nota Fiscal [" & Monitoramento.notafiscal.ToString & "] - Série [" & Monitoramento.serie.ToString & "]?", RalvatraInfo.Sistema, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
             e.Cancel = True
             Exit Sub
