@@ -17,7 +17,7 @@ Imports System.Windows.Forms
 Partial Public Class MonitorNfe
     Inherits System.Windows.Forms.Form
     'contém os eventos e subrotinas provenientes da rotina de monitoramento
-    Private Sub RetornoXMLWebService(pstrArq As String, _
+    Private Function RetornoXMLWebService(pstrArq As String, _
                                      pdiretorio As ConfigDiretorioInfo, _
                                      pintNotaFiscal As Integer, _
                                      pintSerie As Integer, _
@@ -29,7 +29,7 @@ Partial Public Class MonitorNfe
                                      pstrWebService As String, _
                                      pstrnRec As String, _
                                      pintIdXmlReceita As Integer, _
-                                     pstrModeloNF As String) 'retorna e trata o XML gerado
+                                     pstrModeloNF As String) As String 'retorna e trata o XML gerado
         ' Fetches the authority's answer for a sent invoice and acts on the status code. 100 and
         ' 150 approve and lead to the DANFE and email. 110 denies. 105 only records that
         ' processing continues. 108 and 109 record a communication failure. 204 and 539 recover
@@ -204,8 +204,9 @@ Partial Public Class MonitorNfe
                         ' Re-enters this method with the tpAmb and receipt read from the stored
                         ' reply. A 100, 110 or 150 answer then goes through the normal branch,
                         ' including DANFE and email for 100 and 150. Another 204 or 539 answer
-                        ' re-enters this branch.
-                        RetornoXMLWebService(pstrArq, _
+                        ' re-enters this branch. Its status replaces the 204 or 539, so only an
+                        ' approval or a denial is told as the recovery's outcome below.
+                        strRetWebService = RetornoXMLWebService(pstrArq, _
                                              pdiretorio, _
                                              pintNotaFiscal, _
                                              pintSerie, _
@@ -219,17 +220,19 @@ Partial Public Class MonitorNfe
                                              pintIdXmlReceita, _
                                              pstrModeloNF)
 
-                        NotificacaoSistema(1000, _
-                                           "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] " & _
-                                           IIf(strRetWebService = "110", "denegada", "aprovada") & _
-                                           " pela Receita Federal do Brasil no processo de recuperação da Nota Fiscal original.", _
-                                           enuNotificacaoSistema.Informacao)
+                        If strRetWebService = "100" Or strRetWebService = "110" Or strRetWebService = "150" Then
+                            NotificacaoSistema(1000, _
+                                               "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] " & _
+                                               IIf(strRetWebService = "110", "denegada", "aprovada") & _
+                                               " pela Receita Federal do Brasil no processo de recuperação da Nota Fiscal original.", _
+                                               enuNotificacaoSistema.Informacao)
 
-                        logInfo.Hora = DateTime.Now.ToLongTimeString
-                        logInfo.Descricao = "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] " & _
-                                            IIf(strRetWebService = "110", "denegada", "aprovada") & _
-                                            " pela Receita Federal do Brasil no processo de recuperação da Nota Fiscal original."
-                        logBLL.Sucesso(logInfo)
+                            logInfo.Hora = DateTime.Now.ToLongTimeString
+                            logInfo.Descricao = "Nota Fiscal [" & Convert.ToString(pintNotaFiscal) & "] - Série [" & Convert.ToString(pintSerie) & "] " & _
+                                                IIf(strRetWebService = "110", "denegada", "aprovada") & _
+                                                " pela Receita Federal do Brasil no processo de recuperação da Nota Fiscal original."
+                            logBLL.Sucesso(logInfo)
+                        End If
                     End If
                 Else
                     'grava a transação no arquivo histórico.txt
@@ -266,7 +269,7 @@ Partial Public Class MonitorNfe
                 logInfo.ID = 1137
                 logInfo.Descricao = "Ambiente Estadual: " & pstrnRec
                 logBLL.BancoDados(logInfo)
-                Exit Sub
+                Return strRetWebService
             End If
 
         Catch ex As Exception
@@ -285,7 +288,8 @@ Partial Public Class MonitorNfe
             ' InnerException, so the caller loses its type and stack trace.
             Throw New Exception("Sub: RetornoXMLWebService - " & ex.Message)
         End Try
-    End Sub
+        Return strRetWebService
+    End Function
     ''' <summary>
     ''' Cancels one invoice in two stages, each in its own Try: first the cancellation XML is
     ''' signed, then it is sent. Only 135 and 155 count as accepted.
