@@ -132,14 +132,13 @@ Partial Public Class MonitorNfe
                     blnCTeComErro = True
                 End If
 
-                ' The event is sent even when schema validation failed, because the flag is
-                ' checked only after DesacordoCTe returns. The throw below then ends the sub
-                ' through the quiet branch of the outer catch.
-                strRejeicao = _webService.DesacordoCTe(pdiretorio, pstrDiretorio, pstrArq, pstrtpAmb, "1", pintIdCte)
-
+                ' A schema error ends the sub before the send, through the quiet branch of the
+                ' outer catch.
                 If blnCTeComErro Then
                     Throw New Exception("Solicitação de Envio de Evento de Desacordo de CT-e [" & pstrArq & "] com erro de validação")
                 End If
+
+                strRejeicao = _webService.DesacordoCTe(pdiretorio, pstrDiretorio, pstrArq, pstrtpAmb, "1", pintIdCte)
 
                 If strRejeicao = "135" Or strRejeicao = "136" Then
                     NotificacaoSistema(1000, "Solicitação de Envio de Evento de Desacordo de CT-e [" & pstrArq & "] realizada pela Receita Federal do Brasil", enuNotificacaoSistema.Informacao)
