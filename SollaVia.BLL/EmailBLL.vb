@@ -25,7 +25,8 @@ Public Class EmailBLL
         Dim objListaEmailItem As Modelos.ListaEmail
 
         Try
-            For Each arquivo As String In IO.Directory.GetFiles(IO.Directory.GetCurrentDirectory & IO.Path.DirectorySeparatorChar & "envio", "emailsdestinatarios*.txt", IO.SearchOption.TopDirectoryOnly)
+            Dim arquivos As String() = IO.Directory.GetFiles(IO.Directory.GetCurrentDirectory & IO.Path.DirectorySeparatorChar & "envio", "emailsdestinatarios*.txt", IO.SearchOption.TopDirectoryOnly)
+            For Each arquivo As String In arquivos
                 Dim rdrArquivo As New IO.StreamReader(arquivo)
                 Dim strLinha As String
 
@@ -51,8 +52,6 @@ Public Class EmailBLL
                     End If
                 Loop
                 rdrArquivo.Close()
-                ' The file is deleted right after it is read, before anything from it is saved.
-                IO.File.Delete(arquivo)
             Next
 
             ' When no line passes Validar, nothing is saved and the DAL is not called.
@@ -61,6 +60,11 @@ Public Class EmailBLL
 
                 IncluirEmail(obj)
             End If
+            ' The files are deleted only once their recipients are saved; a failure leaves them
+            ' all for the next run.
+            For Each arquivo As String In arquivos
+                IO.File.Delete(arquivo)
+            Next
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

@@ -107,4 +107,18 @@ Public Class ImportacaoTests
         Assert.Equal(If(pintEmailAutomatico = 1, "22333444000155|1|TRANSPORTADORA EXEMPLO LTDA|fretes@transportadora.example 44555666000199|0|CLIENTE EXEMPLO SA|compras@cliente.example", ""),
                      Linhas("cnpj_email", "cnpj, transportadora, nome, email"))
     End Sub
+
+    <Fact>
+    Public Sub ListaDeEmailsQueNaoSeGravaFicaParaOPasseSeguinte()
+        Prepara(1)
+        File.Copy(Path.Combine(strDados, "emailsdestinatarios.txt"), Path.Combine(Directory.CreateDirectory("envio").FullName, "emailsdestinatarios_0001.txt"))
+        RalvatraInfo.porta_base = "9"
+        Assert.ThrowsAny(Of Exception)(Sub() Call New EmailBLL().IncluirEmail())
+        RalvatraInfo.porta_base = "3306"
+
+        Call New EmailBLL().IncluirEmail()
+
+        Assert.Empty(Directory.GetFiles("envio"))
+        Assert.Contains("compras@cliente.example", Linhas("cnpj_email", "email"))
+    End Sub
 End Class
