@@ -844,7 +844,7 @@ Public Class WebServiceDAL : Implements IWebService
                     ' Only the first six or seven characters of the schema name are compared,
                     ' so any suffix is ignored. A schema value shorter than that throws.
                     If (Convert.ToString(dst.Tables("docZip").Rows.Item(x).Item("schema")).Substring(0, 6) = "resNFe") Then
-                        If (dstXmlDownload.Tables("resNFe").Rows(0).Item("CNPJ") IsNot Nothing) Then
+                        If VerificaSeColunaExisteDataRow(dstXmlDownload.Tables("resNFe").Select, "CNPJ") Then
                             strCnpjEmitente = dstXmlDownload.Tables("resNFe").Rows(0).Item("CNPJ")
                         ElseIf (dstXmlDownload.Tables("resNFe").Rows(0).Item("CPF") IsNot Nothing) Then
                             strCnpjEmitente = dstXmlDownload.Tables("resNFe").Rows(0).Item("CPF")
@@ -874,7 +874,7 @@ Public Class WebServiceDAL : Implements IWebService
                         strXmlRetorno = String.Empty
                         blnInsereEvento = True
                     ElseIf Convert.ToString(dst.Tables("docZip").Rows.Item(x).Item("schema")).Substring(0, 7) = "procNFe" Then
-                        If (dstXmlDownload.Tables("emit").Rows(0).Item("CNPJ") IsNot Nothing) Then
+                        If VerificaSeColunaExisteDataRow(dstXmlDownload.Tables("emit").Select, "CNPJ") Then
                             strCnpjEmitente = dstXmlDownload.Tables("emit").Rows(0).Item("CNPJ")
                         ElseIf (dstXmlDownload.Tables("emit").Rows(0).Item("CPF") IsNot Nothing) Then
                             strCnpjEmitente = dstXmlDownload.Tables("emit").Rows(0).Item("CPF")
@@ -936,7 +936,7 @@ Public Class WebServiceDAL : Implements IWebService
                             ' For example, a stored 50 with a new 70 becomes 70, and a stored
                             ' 50 with a new 40 stays 50.
                             strSQLAtualizar2 = "update nferecepcaoevento set " +
-                                                    "statusretorno = case when coalesce(statusretorno,0) = 0 then " + Convert.ToString(intStatusSolicitacao) + " else coalesce(statusretorno,0) end, " +
+                                                    "statussolicitacao = case when coalesce(statussolicitacao,0) = 0 then " + Convert.ToString(intStatusSolicitacao) + " else coalesce(statussolicitacao,0) end, " +
                                                     "tipoevento = case when coalesce(tipoevento,'') = '' then '" + MySqlHelper.EscapeString(strTipoEvento) + "' else coalesce(tipoevento,'') end, " +
                                                     "nsu = case when coalesce(nsu,0) < " + Convert.ToString(intNSU) + " then " + Convert.ToString(intNSU) + " else coalesce(nsu,0) end, " +
                                                     "datahoraretorno = case when datahoraretorno is null then " + strDataHoraRetorno + " else datahoraretorno end, " +

@@ -93,11 +93,11 @@ Module Sefaz
         Return Ler(pdiretorio, "001", "NFe" & pstrChave & "-pro-rec-ret.xml")
     End Function
 
-    Public Function Lote(pstrChave As String, pintNumero As Integer, pstrDestinatario As String) As XmlDocument
+    Public Function Lote(pstrChave As String, pintNumero As Integer, pstrDestinatario As String, Optional pstrEmitente As String = CNPJ) As XmlDocument
         Dim xmlLote As XmlDocument = Documento("<enviNFe xmlns=""" & NS & """ versao=""4.00""><idLote>000000000000001</idLote><indSinc>0</indSinc><NFe xmlns=""" & NS & """>" &
             "<infNFe Id=""NFe" & pstrChave & """ versao=""4.00""><ide><cUF>35</cUF><cNF>" & pstrChave.Substring(35, 8) & "</cNF><natOp>VENDA</natOp><mod>55</mod><serie>1</serie>" &
             "<nNF>" & pintNumero & "</nNF><dhEmi>" & agora.ToString("yyyy-MM-ddTHH:mm:ss") & "-03:00</dhEmi><tpNF>1</tpNF><tpEmis>1</tpEmis><cDV>" & pstrChave.Substring(43) &
-            "</cDV><tpAmb>2</tpAmb></ide><emit><CNPJ>" & CNPJ & "</CNPJ><xNome>EMPRESA TESTE LTDA</xNome><IE>111111111111</IE></emit><dest><CNPJ>" & pstrDestinatario &
+            "</cDV><tpAmb>2</tpAmb></ide><emit>" & If(pstrEmitente.Length = 14, "<CNPJ>" & pstrEmitente & "</CNPJ>", "<CPF>" & pstrEmitente & "</CPF>") & "<xNome>EMPRESA TESTE LTDA</xNome><IE>111111111111</IE></emit><dest><CNPJ>" & pstrDestinatario &
             "</CNPJ><xNome>CLIENTE</xNome></dest><total><ICMSTot><vNF>150.00</vNF></ICMSTot></total></infNFe></NFe></enviNFe>")
         Assina(xmlLote.GetElementsByTagName("NFe")(0), "NFe" & pstrChave)
         Return Documento(xmlLote.OuterXml)
@@ -117,9 +117,9 @@ Module Sefaz
         pelmAlvo.AppendChild(pelmAlvo.OwnerDocument.ImportNode(assinatura.GetXml(), True))
     End Sub
 
-    ' Chave de 44 dígitos: UF, AAMM, CNPJ, modelo, série, número, tpEmis, cNF e dígito módulo 11.
-    Public Function Chave(pintNumero As Integer) As String
-        Dim strChave As String = "35" & agora.ToString("yyMM") & CNPJ & "55001" & pintNumero.ToString("D9") & "1" & sorteio.Next(99999999).ToString("D8")
+    ' Chave de 44 dígitos: UF, AAMM, CNPJ (ou CPF com zeros à esquerda), modelo, série, número, tpEmis, cNF e dígito módulo 11.
+    Public Function Chave(pintNumero As Integer, Optional pstrEmitente As String = CNPJ) As String
+        Dim strChave As String = "35" & agora.ToString("yyMM") & pstrEmitente.PadLeft(14, "0"c) & "55001" & pintNumero.ToString("D9") & "1" & sorteio.Next(99999999).ToString("D8")
         Dim intSoma As Integer = 0
         For i As Integer = 0 To 42
             intSoma += Val(strChave(42 - i)) * (2 + i Mod 8)

@@ -42,6 +42,19 @@ Public Class ManifestacaoDestinatarioTests
     End Sub
 
     <Fact>
+    Public Sub NFeDeEmitenteCPFConsultadaDuasVezesSemManifestacaoAutomatica()
+        RalvatraInfo.manifestacaoautomatica = False
+        Dim intNumero As Integer = NovoNumero()
+        Dim strChave As String = Chave(intNumero, "11222333444")
+        Assert.Equal("100", Campo(Envia(pastas, strChave, Lote(strChave, intNumero, cnpjPerfil, "11222333444")), "infProt", "cStat"))
+        For i As Integer = 1 To 2
+            Sql("insert into nfeconsultadest (id_perfil_cliente, tipoambiente, nsu, cnpjdestinatario) values (@id, '2', '0', @p2)")
+            ExecutaJob("ReprocessandoNFe", pastas)
+        Next
+        Assert.Equal("11222333444|3|", Sql("select concat(cnpjcpfemitente, '|', statussolicitacao, '|', coalesce(statusretorno, '')) from nferecepcaoevento where id_perfil_cliente = @id and chavenfe = @p1", strChave))
+    End Sub
+
+    <Fact>
     Public Sub DesacordoDoCTeEDepoisOComprovante()
         Dim strChave As String = Chave(NovoNumero())
         Sql("insert into ctedesacordo (id_perfil_cliente, tipoambiente, chaveeletronica, tipoevento, descricao, indicativo, observacao) values (@id, 2, @p1, '610110', " &
