@@ -508,10 +508,11 @@ Public Class WebServiceDAL : Implements IWebService
             If pintIdXmlReceita > 0 Then
                 whereId = "and id_xml_receita = " + pintIdXmlReceita.ToString + " "
             End If
-            ' Status 104 also restricts the update to the receipt number in the response. A
+            ' Batch status 104 also restricts the update to the receipt number in the response.
+            ' strRetorno holds the protocol status by now, so the batch status is read again. A
             ' poll result then only closes the row that was sent under that receipt, even when
             ' the same key has other rows.
-            If (strRetorno = "104") Then
+            If (dst1.Tables("retConsReciNFe").Rows(0).Item("cStat").ToString = "104") Then
                 whereId += "and recibo_envio = '" + MySqlHelper.EscapeString(dst1.Tables("retConsReciNFe").Rows(0).Item("nRec").ToString) + "' "
             End If
             strSQLAtualizar = String.Empty
