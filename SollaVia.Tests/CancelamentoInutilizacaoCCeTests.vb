@@ -27,13 +27,14 @@ Public Class CancelamentoInutilizacaoCCeTests
             .smtp = "127.0.0.1", .porta = "2525", .assinaturatexto = "EMPRESA TESTE LTDA", .contaemailvalidado = True})
     End Sub
 
-    <Fact>
-    Public Sub CancelamentoVolta135EORepetidoERecuperadoPelaConsulta()
+    ' Contingência 1 é a SEFAZ-SP; 2 e 3 levam o evento ao serviço de eventos do SVRS e do SVAN.
+    <Theory, InlineData(1), InlineData(2), InlineData(3)>
+    Public Sub CancelamentoVolta135EORepetidoERecuperadoPelaConsulta(pintContingencia As Integer)
         Dim strProtocolo As String = Nothing
         Dim intNumero As Integer
         Dim strChave As String = Autorizada(intNumero, strProtocolo)
         Dim strPedido As String = Evento(strChave, "110111", "<descEvento>Cancelamento</descEvento><nProt>" & strProtocolo & "</nProt><xJust>Cancelamento pedido pelo cliente</xJust>")
-        Dim intPrimeiro As Integer = Pendente(1, intNumero, strChave, strPedido)
+        Dim intPrimeiro As Integer = Pendente(1, intNumero, strChave, strPedido, pintContingencia)
 
         ExecutaJob("ReprocessandoNFe", diretorio)
 
@@ -42,7 +43,7 @@ Public Class CancelamentoInutilizacaoCCeTests
         Assert.Equal("Cancelamento pedido pelo cliente", EventoAssinado("NFe" & strChave & "_v1.00-procCancNFe.xml")("detEvento", NS)("xJust", NS).InnerText)
 
         ' O mesmo pedido outra vez: o stand-in responde 573 e o programa recupera o cancelamento original pela consulta, que já diz 101.
-        Dim intSegundo As Integer = Pendente(1, intNumero, strChave, strPedido)
+        Dim intSegundo As Integer = Pendente(1, intNumero, strChave, strPedido, pintContingencia)
         ExecutaJob("ReprocessandoNFe", diretorio)
 
         Assert.Equal("101", Campo(Ler(diretorio, "Serie_1-Nota_" & intNumero, "NFe" & strChave & "-con-sit-nfe.xml"), "retConsSitNFe", "cStat"))
@@ -126,8 +127,8 @@ Public Class CancelamentoInutilizacaoCCeTests
         Return strChave
     End Function
 
-    Private Function Pendente(pintTipo As Integer, pintNumero As Integer, pstrChave As String, pstrXml As String) As Integer
-        Executa("insert into xml_receita (id_perfil_cliente, tipo, nota_fiscal, nf_serie, chave_nfe, tipo_ambiente, nfe_envio_xml) values (@id, @a, @b, 1, @c, '2', @d)", pintTipo, pintNumero, pstrChave, pstrXml)
+    Private Function Pendente(pintTipo As Integer, pintNumero As Integer, pstrChave As String, pstrXml As String, Optional pintContingencia As Integer = 1) As Integer
+        Executa("insert into xml_receita (id_perfil_cliente, tipo, nota_fiscal, nf_serie, chave_nfe, tipo_ambiente, nfe_envio_xml, contingencia) values (@id, @a, @b, 1, @c, '2', @d, @e)", pintTipo, pintNumero, pstrChave, pstrXml, pintContingencia)
         Dim cmd = DataBase.CriarCommand("select max(id_xml_receita) from xml_receita where id_perfil_cliente = @id", String.Empty, String.Empty)
         cmd.Parameters.AddWithValue("@id", RalvatraInfo.id_perfil_cliente)
         Return CInt(DataBase.ExecuteScalar(cmd))

@@ -144,11 +144,11 @@ Public Class CancelamentoWS
     Private Function Cancelamento_SVRS_Producao_4(pinfoCertificado As X509Certificate2, diretorio As ConfigDiretorioInfo, pxmlNFe As XmlDocument, pstrDiretorioSerieNota As String, _
                                                   pstrIdChaveNFe As String, pintUF As Integer, pstrVersao As String) As String
         Try
-            Dim cancelamentoNFE_svrs = New NFeAutorizacao4.nfe.producao.svrs.NFeAutorizacao4
+            Dim cancelamentoNFE_svrs = New RecepcaoEvento4.nfe.producao.svrs.NFeRecepcaoEvento4
             Dim strRetWS As String = String.Empty
             cancelamentoNFE_svrs.ClientCertificates.Add(pinfoCertificado)
             Dim _XmlRetorno As New XmlDocument
-                _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeAutorizacaoLote(pxmlNFe).OuterXml)
+                _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
             If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
                 IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
@@ -175,11 +175,11 @@ Public Class CancelamentoWS
     Private Function Cancelamento_SVAN_Producao_4(pinfoCertificado As X509Certificate2, diretorio As ConfigDiretorioInfo, pxmlNFe As XmlDocument, pstrDiretorioSerieNota As String, _
                                                   pstrIdChaveNFe As String, pintUF As Integer, pstrVersao As String) As String
         Try
-            Dim cancelamentoNFE_svan = New NFeAutorizacao4.nfe.producao.svan.NFeAutorizacao4
+            Dim cancelamentoNFE_svan = New RecepcaoEvento4.nfe.producao.svan.NFeRecepcaoEvento4
             Dim strRetWS As String = String.Empty
             cancelamentoNFE_svan.ClientCertificates.Add(pinfoCertificado)
             Dim _XmlRetorno As New XmlDocument
-                _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeAutorizacaoLote(pxmlNFe).OuterXml)
+                _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
             If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
                 IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
@@ -268,11 +268,11 @@ Public Class CancelamentoWS
     Private Function Cancelamento_SVRS_Homologacao_4(pinfoCertificado As X509Certificate2, diretorio As ConfigDiretorioInfo, pxmlNFe As XmlDocument, pstrDiretorioSerieNota As String, _
                                                      pstrIdChaveNFe As String, pintUF As Integer, pstrVersao As String) As String
         Try
-            Dim cancelamentoNFE_svrs = New NFeAutorizacao4.nfe.homologacao.svrs.NFeAutorizacao4
+            Dim cancelamentoNFE_svrs = New RecepcaoEvento4.nfe.homologacao.svrs.NFeRecepcaoEvento4
             Dim strRetWS As String = String.Empty
             cancelamentoNFE_svrs.ClientCertificates.Add(pinfoCertificado)
             Dim _XmlRetorno As New XmlDocument
-            _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeAutorizacaoLote(pxmlNFe).OuterXml)
+            _XmlRetorno.LoadXml(cancelamentoNFE_svrs.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
             If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
                 IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)
@@ -298,11 +298,11 @@ Public Class CancelamentoWS
     Private Function Cancelamento_SVAN_Homologacao_4(pinfoCertificado As X509Certificate2, diretorio As ConfigDiretorioInfo, pxmlNFe As XmlDocument, pstrDiretorioSerieNota As String, _
                                                      pstrIdChaveNFe As String, pintUF As Integer, pstrVersao As String) As String
         Try
-            Dim cancelamentoNFE_svan = New NFeAutorizacao4.nfe.homologacao.svan.NFeAutorizacao4
+            Dim cancelamentoNFE_svan = New RecepcaoEvento4.nfe.homologacao.svan.NFeRecepcaoEvento4
             Dim strRetWS As String = String.Empty
             cancelamentoNFE_svan.ClientCertificates.Add(pinfoCertificado)
             Dim _XmlRetorno As New XmlDocument
-            _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeAutorizacaoLote(pxmlNFe).OuterXml)
+            _XmlRetorno.LoadXml(cancelamentoNFE_svan.nfeRecepcaoEvento(pxmlNFe).OuterXml)
 
             If Not IO.Directory.Exists(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota) Then
                 IO.Directory.CreateDirectory(diretorio.diretorio_comunicacao + Path.DirectorySeparatorChar + pstrDiretorioSerieNota)

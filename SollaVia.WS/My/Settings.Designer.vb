@@ -723,6 +723,46 @@ Namespace My
                 Return CType(Me("SollaVia_WS_CTeRecepcaoEvento_cte_homologacao_sp_CteRecepcaoEvento"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://nfe.svrs.rs.gov.br/ws/recepcaoevento/recepcaoevento4.asmx")>  _
+        Public ReadOnly Property SollaVia_WS_RecepcaoEvento4_nfe_producao_svrs_NFeRecepcaoEvento4() As String
+            Get
+                Return CType(Me("SollaVia_WS_RecepcaoEvento4_nfe_producao_svrs_NFeRecepcaoEvento4"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.sefazvirtual.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx")>  _
+        Public ReadOnly Property SollaVia_WS_RecepcaoEvento4_nfe_producao_svan_NFeRecepcaoEvento4() As String
+            Get
+                Return CType(Me("SollaVia_WS_RecepcaoEvento4_nfe_producao_svan_NFeRecepcaoEvento4"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://nfe-homologacao.svrs.rs.gov.br/ws/recepcaoevento/recepcaoevento4.asmx")>  _
+        Public ReadOnly Property SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svrs_NFeRecepcaoEvento4() As String
+            Get
+                Return CType(Me("SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svrs_NFeRecepcaoEvento4"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://hom.sefazvirtual.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx")>  _
+        Public ReadOnly Property SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svan_NFeRecepcaoEvento4() As String
+            Get
+                Return CType(Me("SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svan_NFeRecepcaoEvento4"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

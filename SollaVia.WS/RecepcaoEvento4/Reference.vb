@@ -119,3 +119,63 @@ Namespace RecepcaoEvento4.nfce.homologacao.sp
         End Property
     End Class
 End Namespace
+
+Namespace RecepcaoEvento4.nfe.producao.svrs
+    <WebServiceBinding([Namespace]:=NS)>
+    Public Class NFeRecepcaoEvento4
+        Inherits SoapHttpClientProtocol
+        Public Sub New()
+            Me.SoapVersion = SoapProtocolVersion.Soap12
+            Me.Url = My.MySettings.Default.SollaVia_WS_RecepcaoEvento4_nfe_producao_svrs_NFeRecepcaoEvento4
+        End Sub
+        <SoapDocumentMethod(NS & "/nfeRecepcaoEvento", Use:=Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)>
+        Public Function nfeRecepcaoEvento(<XmlElement([Namespace]:=NS)> ByVal nfeDadosMsg As XmlNode) As <XmlElement("nfeResultMsg", [Namespace]:=NS)> XmlElement
+            Return Me.Invoke("nfeRecepcaoEvento", New Object() {nfeDadosMsg})(0)
+        End Function
+    End Class
+End Namespace
+
+Namespace RecepcaoEvento4.nfe.producao.svan
+    <WebServiceBinding([Namespace]:=NS)>
+    Public Class NFeRecepcaoEvento4
+        Inherits SoapHttpClientProtocol
+        Public Sub New()
+            Me.SoapVersion = SoapProtocolVersion.Soap12
+            Me.Url = My.MySettings.Default.SollaVia_WS_RecepcaoEvento4_nfe_producao_svan_NFeRecepcaoEvento4
+        End Sub
+        <SoapDocumentMethod(NS & "/nfeRecepcaoEvento", Use:=Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)>
+        Public Function nfeRecepcaoEvento(<XmlElement([Namespace]:=NS)> ByVal nfeDadosMsg As XmlNode) As <XmlElement("nfeResultMsg", [Namespace]:=NS)> XmlElement
+            Return Me.Invoke("nfeRecepcaoEvento", New Object() {nfeDadosMsg})(0)
+        End Function
+    End Class
+End Namespace
+
+Namespace RecepcaoEvento4.nfe.homologacao.svrs
+    <WebServiceBinding([Namespace]:=NS)>
+    Public Class NFeRecepcaoEvento4
+        Inherits SoapHttpClientProtocol
+        Public Sub New()
+            Me.SoapVersion = SoapProtocolVersion.Soap12
+            Me.Url = My.MySettings.Default.SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svrs_NFeRecepcaoEvento4
+        End Sub
+        <SoapDocumentMethod(NS & "/nfeRecepcaoEvento", Use:=Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)>
+        Public Function nfeRecepcaoEvento(<XmlElement([Namespace]:=NS)> ByVal nfeDadosMsg As XmlNode) As <XmlElement("nfeResultMsg", [Namespace]:=NS)> XmlElement
+            Return Me.Invoke("nfeRecepcaoEvento", New Object() {nfeDadosMsg})(0)
+        End Function
+    End Class
+End Namespace
+
+Namespace RecepcaoEvento4.nfe.homologacao.svan
+    <WebServiceBinding([Namespace]:=NS)>
+    Public Class NFeRecepcaoEvento4
+        Inherits SoapHttpClientProtocol
+        Public Sub New()
+            Me.SoapVersion = SoapProtocolVersion.Soap12
+            Me.Url = My.MySettings.Default.SollaVia_WS_RecepcaoEvento4_nfe_homologacao_svan_NFeRecepcaoEvento4
+        End Sub
+        <SoapDocumentMethod(NS & "/nfeRecepcaoEvento", Use:=Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)>
+        Public Function nfeRecepcaoEvento(<XmlElement([Namespace]:=NS)> ByVal nfeDadosMsg As XmlNode) As <XmlElement("nfeResultMsg", [Namespace]:=NS)> XmlElement
+            Return Me.Invoke("nfeRecepcaoEvento", New Object() {nfeDadosMsg})(0)
+        End Function
+    End Class
+End Namespace
